@@ -6,6 +6,14 @@ Imports Npgsql
 Partial Public Class Account_Login
     Inherits System.Web.UI.Page
 
+    Protected Sub Page_Load(sender As Object, e As EventArgs) Handles Me.Load
+     If IsPostBack = False Then
+      Session.Remove("identy")
+      Session.Remove("usverr")
+      TextBox1.Focus()
+     End If
+    End Sub
+
     Protected Sub trylogin(sender As Object, e As EventArgs) Handles Button1.Click
      Dim login As String
      Dim pass As String
