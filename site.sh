@@ -14,28 +14,28 @@ CONN=$(sed -n 's/.*name="DefaultConnection" connectionString="\([^"]*\)".*/\1/p'
 PGPORT=$(echo "$CONN" | sed -n 's/.*Port=\([0-9]*\).*/\1/p')
 DBNAME=$(echo "$CONN" | sed -n 's/.*Database=\([^;]*\).*/\1/p')
 export MONO_IOMAP=all
+# PostgreSQL's files live where the user postgres can reach them whatever the checkout's path.
+PGDIR=$RUN/pg; [ "$(id -u)" = 0 ] && PGDIR=$(getent passwd postgres | cut -d: -f6)/docreg-$PGPORT
 
 as_postgres() { if [ "$(id -u)" = 0 ]; then su postgres -s /bin/sh -c "$1"; else sh -c "$1"; fi; }
 psql_db() { psql -h "$SITE_ADDRESS" -p "$PGPORT" -U postgres -v ON_ERROR_STOP=1 -q "$@"; }
 
 install() {
-  command -v mono >/dev/null && command -v fastcgi-mono-server4 >/dev/null && command -v nginx >/dev/null && return
+  command -v mono >/dev/null && command -v fastcgi-mono-server4 >/dev/null && command -v nginx >/dev/null && command -v curl >/dev/null && return
   SUDO=; [ "$(id -u)" = 0 ] || SUDO=sudo
   $SUDO apt-get update -q
-  DEBIAN_FRONTEND=noninteractive $SUDO apt-get install -y -q mono-devel mono-fastcgi-server4 nginx-light
+  DEBIAN_FRONTEND=noninteractive $SUDO apt-get install -y -q mono-devel mono-fastcgi-server4 nginx-light curl
 }
 
 build() { dotnet build src/App.vbproj -nologo -v q; }
 
 start_db() {
-  mkdir -p "$RUN"
-  if [ ! -f "$RUN/pgdata/PG_VERSION" ]; then
-    mkdir -p "$RUN/pgdata" && chown postgres "$RUN/pgdata" 2>/dev/null || true
-    as_postgres "initdb -D '$RUN/pgdata' -U postgres --auth=trust -E UTF8 --locale=C >/dev/null"
+  if [ ! -f "$PGDIR/data/PG_VERSION" ]; then
+    mkdir -p "$PGDIR" && chown postgres "$PGDIR" 2>/dev/null || true
+    as_postgres "initdb -D '$PGDIR/data' -U postgres --auth=trust -E UTF8 --locale=C >/dev/null"
   fi
-  if ! as_postgres "pg_ctl -D '$RUN/pgdata' status" >/dev/null 2>&1; then
-    touch "$RUN/postgres.log" && chown postgres "$RUN/postgres.log" 2>/dev/null || true
-    as_postgres "pg_ctl -D '$RUN/pgdata' -l '$RUN/postgres.log' -w -o \"-p $PGPORT -k /tmp -c listen_addresses=$SITE_ADDRESS\" start" >/dev/null
+  if ! as_postgres "pg_ctl -D '$PGDIR/data' status" >/dev/null 2>&1; then
+    as_postgres "pg_ctl -D '$PGDIR/data' -l '$PGDIR/postgres.log' -w -o \"-p $PGPORT -k /tmp -c listen_addresses=$SITE_ADDRESS\" start" >/dev/null
   fi
 }
 
@@ -89,7 +89,6 @@ CONF
 stop_site() {
   local dir=$RUN/$1
   [ -f "$dir/nginx.pid" ] && kill "$(cat "$dir/nginx.pid")" 2>/dev/null || true
-  [ -f "$dir/mono.pid" ] && pkill -P "$(cat "$dir/mono.pid")" 2>/dev/null || true
   [ -f "$dir/mono.pid" ] && kill "$(cat "$dir/mono.pid")" 2>/dev/null || true
   rm -f "$dir/nginx.pid" "$dir/mono.pid"
 }
@@ -102,7 +101,7 @@ case "${1:-}" in
     ;;
   stop)
     stop_site site; stop_site testsite
-    [ -f "$RUN/pgdata/PG_VERSION" ] && as_postgres "pg_ctl -D '$RUN/pgdata' -m fast stop" >/dev/null 2>&1 || true
+    [ -f "$PGDIR/data/PG_VERSION" ] && as_postgres "pg_ctl -D '$PGDIR/data' -m fast stop" >/dev/null 2>&1 || true
     ;;
   test)
     install; build; start_db; create_db "${DBNAME}_test" fresh

@@ -27,7 +27,7 @@ Partial Public Class _Default
         searchtext = Replace(searchtext, "drop ", "")
         searchtext = Replace(searchtext, "DROP ", "")
         ' The session keeps the cleaned text, not what was typed.
-        Session("serr") = searchtext
+        Session("serr") = searchtext & ""
         ' False leaves the search open to every row of the organisation; True also requires a
         ' match on the pop columns.
         If Not vivivi Then

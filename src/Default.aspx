@@ -53,6 +53,7 @@
                 </Columns>
             </asp:GridView>
             <asp:SqlDataSource ID="SqlDataSource1" runat="server" ProviderName="Npgsql" CancelSelectOnNullParameter="false"
+                SelectCommand="SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dkk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dkk0, 'DD.MM.YYYY') END) AS dkk, to_number(nmestonah, '9999999999') AS nmm FROM vx WHERE org= @bassa and (pop1= @uusa or pop2= @uusa or pop3= @uusa or pop4= @uusa or pop5= @uusa or pop1= @adda or pop2= @adda or pop3= @adda or pop4= @adda or pop5= @adda) ORDER BY nom DESC"
                 ConnectionString="<%$ ConnectionStrings:DefaultConnection %>">
                 <SelectParameters>
                     <asp:SessionParameter Name="bassa" SessionField="baas" Type="Decimal" />
@@ -74,6 +75,7 @@
                 </Columns>
             </asp:GridView>
             <asp:SqlDataSource ID="SqlDataSource2" runat="server" ProviderName="Npgsql" CancelSelectOnNullParameter="false"
+                SelectCommand="SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dsk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dsk0, 'DD.MM.YYYY') END) AS dsk, to_number(nmestonah, '9999999999') AS nmm FROM ish WHERE org= @bassa and (pop1= @uusa or pop2= @uusa or pop3= @uusa or pop4= @uusa or pop5= @uusa or pop1= @adda or pop2= @adda or pop3= @adda or pop4= @adda or pop5= @adda) ORDER BY nomis DESC"
                 ConnectionString="<%$ ConnectionStrings:DefaultConnection %>">
                 <SelectParameters>
                     <asp:SessionParameter Name="bassa" SessionField="baas" Type="Decimal" />
@@ -89,12 +91,13 @@
                     <asp:BoundField DataField="nomis" HeaderText="Код" SortExpression="nomis" />
                     <asp:BoundField DataField="nmestonah" HeaderText="Номер" SortExpression="nmestonah" />
                     <asp:BoundField DataField="datt" HeaderText="Дата" SortExpression="datt" DataFormatString="{0:dd.MM.yyyy}" />
-                    <asp:BoundField DataField="pol" HeaderText="Получатель" SortExpression="pol" />
+                    <asp:BoundField DataField="poluch" HeaderText="Получатель" SortExpression="poluch" />
                     <asp:BoundField DataField="tema" HeaderText="Тема" SortExpression="tema" />
                     <asp:BoundField DataField="dsk" HeaderText="Срок" SortExpression="dsk" DataFormatString="{0:dd.MM.yyyy}" />
                 </Columns>
             </asp:GridView>
             <asp:SqlDataSource ID="SqlDataSource3" runat="server" ProviderName="Npgsql" CancelSelectOnNullParameter="false"
+                SelectCommand="SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dsk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dsk0, 'DD.MM.YYYY') END) AS dsk, to_number(nmestonah, '9999999999') AS nmm FROM vnu WHERE org= @bassa and (pop1= @uusa or pop2= @uusa or pop3= @uusa or pop4= @uusa or pop5= @uusa or pop1= @adda or pop2= @adda or pop3= @adda or pop4= @adda or pop5= @adda) ORDER BY nomis DESC"
                 ConnectionString="<%$ ConnectionStrings:DefaultConnection %>">
                 <SelectParameters>
                     <asp:SessionParameter Name="bassa" SessionField="baas" Type="Decimal" />
@@ -136,8 +139,53 @@
                 <asp:Panel ID="Panel7" runat="server" Visible="false">
                     <asp:Label ID="Label1" runat="server" /> <asp:Button ID="Button9" runat="server" />
                 </asp:Panel>
+                <p>Прочие файлы</p>
+                <asp:GridView ID="GridView9" runat="server" DataSourceID="SqlDataSource10" AutoGenerateColumns="false"
+                    OnRowDataBound="GridView_RowDataBoundG">
+                    <Columns>
+                        <asp:BoundField DataField="dopn" HeaderText="Код" />
+                        <asp:BoundField DataField="foto1" HeaderText="Файл" />
+                    </Columns>
+                </asp:GridView>
+                <asp:SqlDataSource ID="SqlDataSource10" runat="server" ProviderName="Npgsql"
+                    ConnectionString="<%$ ConnectionStrings:DefaultConnection %>"
+                    SelectCommand="SELECT dopn, foto1 FROM avxof WHERE nnreg = @nini ORDER BY dopn">
+                    <SelectParameters>
+                        <asp:SessionParameter Name="nini" SessionField="nini" Type="Decimal" />
+                    </SelectParameters>
+                </asp:SqlDataSource>
                 <p><asp:Button ID="Button5" runat="server" Visible="false" /></p>
+                <p>Сканированные страницы</p>
+                <asp:GridView ID="GridView5" runat="server" DataSourceID="SqlDataSource5" AutoGenerateColumns="false"
+                    OnRowDataBound="GridView_RowDataBoundF">
+                    <Columns>
+                        <asp:BoundField DataField="dopn" HeaderText="Код" />
+                        <asp:BoundField DataField="put" HeaderText="Файл" />
+                    </Columns>
+                </asp:GridView>
+                <asp:SqlDataSource ID="SqlDataSource5" runat="server" ProviderName="Npgsql"
+                    ConnectionString="<%$ ConnectionStrings:DefaultConnection %>"
+                    SelectCommand="SELECT dopn, put FROM fotvx WHERE nnreg = @nini ORDER BY dopn">
+                    <SelectParameters>
+                        <asp:SessionParameter Name="nini" SessionField="nini" Type="Decimal" />
+                    </SelectParameters>
+                </asp:SqlDataSource>
                 <p><asp:Button ID="Button8" runat="server" Visible="false" /></p>
+                <p>Приложения</p>
+                <asp:GridView ID="GridView7" runat="server" DataSourceID="SqlDataSource8" AutoGenerateColumns="false"
+                    OnRowDataBound="GridView_RowDataBoundP">
+                    <Columns>
+                        <asp:BoundField DataField="nono" HeaderText="Код" />
+                        <asp:BoundField DataField="pdf" HeaderText="Файл" />
+                    </Columns>
+                </asp:GridView>
+                <asp:SqlDataSource ID="SqlDataSource8" runat="server" ProviderName="Npgsql"
+                    ConnectionString="<%$ ConnectionStrings:DefaultConnection %>"
+                    SelectCommand="SELECT nono, pdf FROM vxpril WHERE nomm = @nini ORDER BY nono">
+                    <SelectParameters>
+                        <asp:SessionParameter Name="nini" SessionField="nini" Type="Decimal" />
+                    </SelectParameters>
+                </asp:SqlDataSource>
                 <p><asp:Button ID="Button3" runat="server" Visible="false" /></p>
             </asp:Panel>
             <asp:Panel ID="Panel5" runat="server" Visible="false">
@@ -168,7 +216,37 @@
                 <asp:Panel ID="Panel8" runat="server" Visible="false">
                     <asp:Label ID="Label2" runat="server" /> <asp:Button ID="Button10" runat="server" />
                 </asp:Panel>
+                <p>Прочие файлы</p>
+                <asp:GridView ID="GridView10" runat="server" DataSourceID="SqlDataSource11" AutoGenerateColumns="false"
+                    OnRowDataBound="GridView_RowDataBoundG">
+                    <Columns>
+                        <asp:BoundField DataField="dopn" HeaderText="Код" />
+                        <asp:BoundField DataField="foto1" HeaderText="Файл" />
+                    </Columns>
+                </asp:GridView>
+                <asp:SqlDataSource ID="SqlDataSource11" runat="server" ProviderName="Npgsql"
+                    ConnectionString="<%$ ConnectionStrings:DefaultConnection %>"
+                    SelectCommand="SELECT dopn, foto1 FROM aisof WHERE nnreg = @nini ORDER BY dopn">
+                    <SelectParameters>
+                        <asp:SessionParameter Name="nini" SessionField="nini" Type="Decimal" />
+                    </SelectParameters>
+                </asp:SqlDataSource>
                 <p><asp:Button ID="Button6" runat="server" Visible="false" /></p>
+                <p>Сканированные страницы</p>
+                <asp:GridView ID="GridView4" runat="server" DataSourceID="SqlDataSource6" AutoGenerateColumns="false"
+                    OnRowDataBound="GridView_RowDataBoundF">
+                    <Columns>
+                        <asp:BoundField DataField="dopn" HeaderText="Код" />
+                        <asp:BoundField DataField="put" HeaderText="Файл" />
+                    </Columns>
+                </asp:GridView>
+                <asp:SqlDataSource ID="SqlDataSource6" runat="server" ProviderName="Npgsql"
+                    ConnectionString="<%$ ConnectionStrings:DefaultConnection %>"
+                    SelectCommand="SELECT dopn, put FROM fotis WHERE nnreg = @nini ORDER BY dopn">
+                    <SelectParameters>
+                        <asp:SessionParameter Name="nini" SessionField="nini" Type="Decimal" />
+                    </SelectParameters>
+                </asp:SqlDataSource>
                 <p><asp:Button ID="Button1" runat="server" Visible="false" /></p>
             </asp:Panel>
             <asp:Panel ID="Panel6" runat="server" Visible="false">
@@ -197,8 +275,53 @@
                 <asp:Panel ID="Panel9" runat="server" Visible="false">
                     <asp:Label ID="Label3" runat="server" /> <asp:Button ID="Button11" runat="server" />
                 </asp:Panel>
+                <p>Прочие файлы</p>
+                <asp:GridView ID="GridView11" runat="server" DataSourceID="SqlDataSource12" AutoGenerateColumns="false"
+                    OnRowDataBound="GridView_RowDataBoundG">
+                    <Columns>
+                        <asp:BoundField DataField="dopn" HeaderText="Код" />
+                        <asp:BoundField DataField="foto1" HeaderText="Файл" />
+                    </Columns>
+                </asp:GridView>
+                <asp:SqlDataSource ID="SqlDataSource12" runat="server" ProviderName="Npgsql"
+                    ConnectionString="<%$ ConnectionStrings:DefaultConnection %>"
+                    SelectCommand="SELECT dopn, foto1 FROM avnof WHERE nnreg = @nini ORDER BY dopn">
+                    <SelectParameters>
+                        <asp:SessionParameter Name="nini" SessionField="nini" Type="Decimal" />
+                    </SelectParameters>
+                </asp:SqlDataSource>
                 <p><asp:Button ID="Button7" runat="server" Visible="false" /></p>
+                <p>Сканированные страницы</p>
+                <asp:GridView ID="GridView6" runat="server" DataSourceID="SqlDataSource7" AutoGenerateColumns="false"
+                    OnRowDataBound="GridView_RowDataBoundF">
+                    <Columns>
+                        <asp:BoundField DataField="dopn" HeaderText="Код" />
+                        <asp:BoundField DataField="put" HeaderText="Файл" />
+                    </Columns>
+                </asp:GridView>
+                <asp:SqlDataSource ID="SqlDataSource7" runat="server" ProviderName="Npgsql"
+                    ConnectionString="<%$ ConnectionStrings:DefaultConnection %>"
+                    SelectCommand="SELECT dopn, put FROM fotvnu WHERE nnreg = @nini ORDER BY dopn">
+                    <SelectParameters>
+                        <asp:SessionParameter Name="nini" SessionField="nini" Type="Decimal" />
+                    </SelectParameters>
+                </asp:SqlDataSource>
                 <p><asp:Button ID="Button2" runat="server" Visible="false" /></p>
+                <p>Приложения</p>
+                <asp:GridView ID="GridView8" runat="server" DataSourceID="SqlDataSource9" AutoGenerateColumns="false"
+                    OnRowDataBound="GridView_RowDataBoundP">
+                    <Columns>
+                        <asp:BoundField DataField="nono" HeaderText="Код" />
+                        <asp:BoundField DataField="pdf" HeaderText="Файл" />
+                    </Columns>
+                </asp:GridView>
+                <asp:SqlDataSource ID="SqlDataSource9" runat="server" ProviderName="Npgsql"
+                    ConnectionString="<%$ ConnectionStrings:DefaultConnection %>"
+                    SelectCommand="SELECT nono, pdf FROM vnpril WHERE nomm = @nini ORDER BY nono">
+                    <SelectParameters>
+                        <asp:SessionParameter Name="nini" SessionField="nini" Type="Decimal" />
+                    </SelectParameters>
+                </asp:SqlDataSource>
                 <p><asp:Button ID="Button4" runat="server" Visible="false" /></p>
             </asp:Panel>
         </asp:Panel>

@@ -49,7 +49,7 @@ Partial Public Class Account_Login
      pass = Replace(pass, "DROP ", "")
      Using cn As New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
       Dim cmd As New NpgsqlCommand("SELECT text, psw, webo FROM login9 where text = @login;", cn)
-      cmd.Parameters.AddWithValue("login", login)
+      cmd.Parameters.AddWithValue("login", login & "")
       Dim logincheck As String
       Dim access As Boolean
       Dim dr As NpgsqlDataReader
