@@ -141,7 +141,7 @@
                 </asp:Panel>
                 <p>Прочие файлы</p>
                 <asp:GridView ID="GridView9" runat="server" DataSourceID="SqlDataSource10" AutoGenerateColumns="false"
-                    OnRowDataBound="GridView_RowDataBoundG">
+                    OnRowDataBound="GridView_RowDataBoundG" EmptyDataText="Нет файлов">
                     <Columns>
                         <asp:BoundField DataField="dopn" HeaderText="Код" />
                         <asp:BoundField DataField="foto1" HeaderText="Файл" />
@@ -157,7 +157,7 @@
                 <p><asp:Button ID="Button5" runat="server" Visible="false" /></p>
                 <p>Сканированные страницы</p>
                 <asp:GridView ID="GridView5" runat="server" DataSourceID="SqlDataSource5" AutoGenerateColumns="false"
-                    OnRowDataBound="GridView_RowDataBoundF">
+                    OnRowDataBound="GridView_RowDataBoundF" EmptyDataText="Нет файлов">
                     <Columns>
                         <asp:BoundField DataField="dopn" HeaderText="Код" />
                         <asp:BoundField DataField="put" HeaderText="Файл" />
@@ -173,7 +173,7 @@
                 <p><asp:Button ID="Button8" runat="server" Visible="false" /></p>
                 <p>Приложения</p>
                 <asp:GridView ID="GridView7" runat="server" DataSourceID="SqlDataSource8" AutoGenerateColumns="false"
-                    OnRowDataBound="GridView_RowDataBoundP">
+                    OnRowDataBound="GridView_RowDataBoundP" EmptyDataText="Нет файлов">
                     <Columns>
                         <asp:BoundField DataField="nono" HeaderText="Код" />
                         <asp:BoundField DataField="pdf" HeaderText="Файл" />
@@ -218,7 +218,7 @@
                 </asp:Panel>
                 <p>Прочие файлы</p>
                 <asp:GridView ID="GridView10" runat="server" DataSourceID="SqlDataSource11" AutoGenerateColumns="false"
-                    OnRowDataBound="GridView_RowDataBoundG">
+                    OnRowDataBound="GridView_RowDataBoundG" EmptyDataText="Нет файлов">
                     <Columns>
                         <asp:BoundField DataField="dopn" HeaderText="Код" />
                         <asp:BoundField DataField="foto1" HeaderText="Файл" />
@@ -234,7 +234,7 @@
                 <p><asp:Button ID="Button6" runat="server" Visible="false" /></p>
                 <p>Сканированные страницы</p>
                 <asp:GridView ID="GridView4" runat="server" DataSourceID="SqlDataSource6" AutoGenerateColumns="false"
-                    OnRowDataBound="GridView_RowDataBoundF">
+                    OnRowDataBound="GridView_RowDataBoundF" EmptyDataText="Нет файлов">
                     <Columns>
                         <asp:BoundField DataField="dopn" HeaderText="Код" />
                         <asp:BoundField DataField="put" HeaderText="Файл" />
@@ -277,7 +277,7 @@
                 </asp:Panel>
                 <p>Прочие файлы</p>
                 <asp:GridView ID="GridView11" runat="server" DataSourceID="SqlDataSource12" AutoGenerateColumns="false"
-                    OnRowDataBound="GridView_RowDataBoundG">
+                    OnRowDataBound="GridView_RowDataBoundG" EmptyDataText="Нет файлов">
                     <Columns>
                         <asp:BoundField DataField="dopn" HeaderText="Код" />
                         <asp:BoundField DataField="foto1" HeaderText="Файл" />
@@ -293,7 +293,7 @@
                 <p><asp:Button ID="Button7" runat="server" Visible="false" /></p>
                 <p>Сканированные страницы</p>
                 <asp:GridView ID="GridView6" runat="server" DataSourceID="SqlDataSource7" AutoGenerateColumns="false"
-                    OnRowDataBound="GridView_RowDataBoundF">
+                    OnRowDataBound="GridView_RowDataBoundF" EmptyDataText="Нет файлов">
                     <Columns>
                         <asp:BoundField DataField="dopn" HeaderText="Код" />
                         <asp:BoundField DataField="put" HeaderText="Файл" />
@@ -309,7 +309,7 @@
                 <p><asp:Button ID="Button2" runat="server" Visible="false" /></p>
                 <p>Приложения</p>
                 <asp:GridView ID="GridView8" runat="server" DataSourceID="SqlDataSource9" AutoGenerateColumns="false"
-                    OnRowDataBound="GridView_RowDataBoundP">
+                    OnRowDataBound="GridView_RowDataBoundP" EmptyDataText="Нет файлов">
                     <Columns>
                         <asp:BoundField DataField="nono" HeaderText="Код" />
                         <asp:BoundField DataField="pdf" HeaderText="Файл" />
