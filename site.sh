@@ -13,7 +13,6 @@ RUN=$ROOT/run
 CONN=$(sed -n 's/.*name="DefaultConnection" connectionString="\([^"]*\)".*/\1/p' src/Web.config)
 PGPORT=$(echo "$CONN" | sed -n 's/.*Port=\([0-9]*\).*/\1/p')
 DBNAME=$(echo "$CONN" | sed -n 's/.*Database=\([^;]*\).*/\1/p')
-export MONO_IOMAP=all
 # PostgreSQL's files live where the user postgres can reach them whatever the checkout's path.
 PGDIR=$RUN/pg; [ "$(id -u)" = 0 ] && PGDIR=$(getent passwd postgres | cut -d: -f6)/docreg-$PGPORT
 
