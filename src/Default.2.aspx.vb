@@ -196,7 +196,7 @@ Partial Public Class _Default
                                 If IsPostBack = False Then
                                     If Len(Trim(dataReader.GetString(7))) > 1 Then
                                         nvs1 = dataReader.GetString(7)
-                                        u10 = dataReader.GetString(0)
+                                        u10 = dataReader.GetDecimal(0)
                                         DropDownList2.SelectedValue = nvs1
                                         Session("babba") = 1
                                         jurrooo = dataReader.GetString(7)

@@ -117,9 +117,14 @@ End Class
 ''' <summary>Loads data.sql into the test database (TEST_DB) once, before the tests.</summary>
 Public Class TestData
     Public Sub New()
+        Execute(File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "data.sql")))
+    End Sub
+
+    ''' <summary>Runs SQL on the test database, for a test that arranges rows of its own.</summary>
+    Public Shared Sub Execute(sql As String)
         Using cn As New NpgsqlConnection(Environment.GetEnvironmentVariable("TEST_DB"))
             cn.Open()
-            Using cmd As New NpgsqlCommand(File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "data.sql")), cn)
+            Using cmd As New NpgsqlCommand(sql, cn)
                 cmd.ExecuteNonQuery()
             End Using
         End Using

@@ -77,4 +77,18 @@ Public Class RegisterTests
         Assert.Equal({"111", "112"}, b.Post("__EVENTTARGET", "GridView1", "__EVENTARGUMENT", "Page$2").Keys)
         Assert.Equal({"111", "112"}, b.Visit("Default.aspx").Keys)
     End Sub
+
+    <Fact>
+    Public Sub WithoutOrganisationOneTheLowestNamedOrganisationIsPicked()
+        TestData.Execute("UPDATE rekv SET nn = nn + 10; INSERT INTO rekv (nn, naim) VALUES (3, 'Северный завод'), (7, 'Южная база');" &
+            "INSERT INTO vx (nom, org, nmestonah, datt0) VALUES (301, 3, '1', '01.05.2026'), (302, 3, '2', '02.05.2026'), (701, 7, '1', '03.05.2026')")
+        Try
+            Dim b = Admin()
+            Assert.Equal(200, CInt(b.Status))
+            Assert.Contains("<option selected=""selected"" value=""Северный завод"">", b.Html)
+            Assert.Equal({"302", "301"}, b.Keys)
+        Finally
+            TestData.Execute("DELETE FROM vx WHERE org IN (3, 7); DELETE FROM rekv WHERE nn IN (3, 7); UPDATE rekv SET nn = nn - 10")
+        End Try
+    End Sub
 End Class
