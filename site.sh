@@ -78,7 +78,7 @@ http {
 CONF
   nginx -c "$dir/nginx.conf" -p "$dir"
   for _ in $(seq 120); do
-    curl -s -o /dev/null -m 60 "http://$SITE_ADDRESS:$port/About.aspx" && return 0
+    curl -sf -o /dev/null -m 60 "http://$SITE_ADDRESS:$port/About.aspx" && return 0
     sleep 1
   done
   echo "the site did not answer on $SITE_ADDRESS:$port; see $dir/mono.log" >&2
