@@ -1049,10 +1049,10 @@ Partial Public Class _Default
             End If
 
             ' With no type selected, as when every type was removed for lack of rights, the record
-            ' is cleared and the page reloads without a query string.
+            ' is cleared, and a page opened with a query string reloads without it.
             If DropDownList1.SelectedValue = "" Then
                 Session("nini") = 0
-                Response.Redirect("Default.aspx")
+                If Request.QueryString.Count > 0 Then Response.Redirect("Default.aspx")
             End If
 
             ' The saved status filter is restored only on first load and only when it is one of

@@ -319,8 +319,9 @@ Partial Public Class _Default
                         httpResponse.Clear()
                         httpResponse.Buffer = True
                         httpResponse.ContentType = "application/octet-stream"
-                        ' The stored name goes into the header as it is, untrimmed.
-                        httpResponse.AddHeader("content-disposition", "attachment;filename=" & s)
+                        ' The stored name goes into the header untrimmed, percent-encoded as UTF-8
+                        ' in filename*, so spaces, commas and non-Latin letters arrive intact.
+                        httpResponse.AddHeader("content-disposition", "attachment;filename*=UTF-8''" & Uri.EscapeDataString(s))
                         httpResponse.Charset = ""
                         httpResponse.Cache.SetCacheability(System.Web.HttpCacheability.NoCache)
                         httpResponse.BinaryWrite(CType(DR.GetValue(0), Byte()))
@@ -388,7 +389,7 @@ Partial Public Class _Default
                         httpResponse.Clear()
                         httpResponse.Buffer = True
                         httpResponse.ContentType = "application/octet-stream"
-                        httpResponse.AddHeader("content-disposition", "attachment;filename=" & s)
+                        httpResponse.AddHeader("content-disposition", "attachment;filename*=UTF-8''" & Uri.EscapeDataString(s))
                         httpResponse.Charset = ""
                         httpResponse.Cache.SetCacheability(System.Web.HttpCacheability.NoCache)
                         ' End aborts the request here, so only the first row with content is sent.
@@ -456,7 +457,7 @@ Partial Public Class _Default
                         httpResponse.Clear()
                         httpResponse.Buffer = True
                         httpResponse.ContentType = "application/octet-stream"
-                        httpResponse.AddHeader("content-disposition", "attachment;filename=" & s)
+                        httpResponse.AddHeader("content-disposition", "attachment;filename*=UTF-8''" & Uri.EscapeDataString(s))
                         httpResponse.Charset = ""
                         httpResponse.Cache.SetCacheability(System.Web.HttpCacheability.NoCache)
                         ' End aborts the request here, so only the first row with content is sent.
@@ -522,7 +523,7 @@ Partial Public Class _Default
                         httpResponse.Clear()
                         httpResponse.Buffer = True
                         httpResponse.ContentType = "application/octet-stream"
-                        httpResponse.AddHeader("content-disposition", "attachment;filename=" & s)
+                        httpResponse.AddHeader("content-disposition", "attachment;filename*=UTF-8''" & Uri.EscapeDataString(s))
                         httpResponse.Charset = ""
                         httpResponse.Cache.SetCacheability(System.Web.HttpCacheability.NoCache)
                         ' End aborts the request here, so only the first row with content is sent.

@@ -73,7 +73,7 @@ Partial Public Class _Default
                         ' save the file rather than show it.
                         Response.ContentType = "application/octet-stream"
 
-                        Response.AddHeader("content-disposition", "attachment;filename=" & FileName)
+                        Response.AddHeader("content-disposition", "attachment;filename*=UTF-8''" & Uri.EscapeDataString(FileName))
                         Response.Charset = ""
 
                         ' This keeps caches from storing the file, so each click fetches the
@@ -152,7 +152,7 @@ Partial Public Class _Default
                         Response.Buffer = True
                         Response.ContentType = "application/octet-stream"
 
-                        Response.AddHeader("content-disposition", "attachment;filename=" & FileName)
+                        Response.AddHeader("content-disposition", "attachment;filename*=UTF-8''" & Uri.EscapeDataString(FileName))
                         Response.Charset = ""
 
                         Response.Cache.SetCacheability(HttpCacheability.NoCache)
@@ -221,7 +221,7 @@ Partial Public Class _Default
                         Response.Buffer = True
                         Response.ContentType = "application/octet-stream"
 
-                        Response.AddHeader("content-disposition", "attachment;filename=" & FileName)
+                        Response.AddHeader("content-disposition", "attachment;filename*=UTF-8''" & Uri.EscapeDataString(FileName))
                         Response.Charset = ""
 
                         Response.Cache.SetCacheability(HttpCacheability.NoCache)
@@ -290,7 +290,7 @@ Partial Public Class _Default
                         Response.Buffer = True
                         Response.ContentType = "application/octet-stream"
 
-                        Response.AddHeader("content-disposition", "attachment;filename=" & FileName)
+                        Response.AddHeader("content-disposition", "attachment;filename*=UTF-8''" & Uri.EscapeDataString(FileName))
                         Response.Charset = ""
 
                         Response.Cache.SetCacheability(HttpCacheability.NoCache)
@@ -374,7 +374,7 @@ Partial Public Class _Default
                         Response.Buffer = True
                         Response.ContentType = "application/octet-stream"
 
-                        Response.AddHeader("content-disposition", "attachment;filename=" & FileName)
+                        Response.AddHeader("content-disposition", "attachment;filename*=UTF-8''" & Uri.EscapeDataString(FileName))
                         Response.Charset = ""
 
                         Response.Cache.SetCacheability(HttpCacheability.NoCache)
@@ -454,7 +454,7 @@ Partial Public Class _Default
                         Response.Buffer = True
                         Response.ContentType = "application/octet-stream"
 
-                        Response.AddHeader("content-disposition", "attachment;filename=" & FileName)
+                        Response.AddHeader("content-disposition", "attachment;filename*=UTF-8''" & Uri.EscapeDataString(FileName))
                         Response.Charset = ""
 
                         Response.Cache.SetCacheability(HttpCacheability.NoCache)
@@ -531,7 +531,7 @@ Partial Public Class _Default
                         Response.Buffer = True
                         Response.ContentType = "application/octet-stream"
 
-                        Response.AddHeader("content-disposition", "attachment;filename=" & FileName)
+                        Response.AddHeader("content-disposition", "attachment;filename*=UTF-8''" & Uri.EscapeDataString(FileName))
                         Response.Charset = ""
 
                         Response.Cache.SetCacheability(HttpCacheability.NoCache)

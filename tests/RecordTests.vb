@@ -47,7 +47,7 @@ Public Class RecordTests
     <InlineData("Исходящие", "1", "ig=22", "Button6", "other-is.txt", "1601")>
     <InlineData("Исходящие", "1", "", "Button10", "out.doc", "0101")>
     <InlineData("Внутренние", "1", "if=31", "Button2", "scan-vnu.jpg", "1f01")>
-    <InlineData("Внутренние", "1", "ip=32", "Button4", "pril-vnu.pdf", "2001")>
+    <InlineData("Внутренние", "1", "ip=32", "Button4", "Приказ 1, копия.pdf", "2001")>
     <InlineData("Внутренние", "1", "ig=33", "Button7", "other-vnu.txt", "2101")>
     <InlineData("Внутренние", "1", "", "Button11", "order.doc", "0301")>
     Public Sub EachFileButtonSendsTheStoredBytes(type As String, key As String, link As String, button As String, name As String, bytes As String)
@@ -55,7 +55,7 @@ Public Class RecordTests
         If link <> "" Then b.Visit("Default.aspx?" & link)
         Assert.Equal("Открыть файл " & name, b.Button(button))
         b.Post(button, b.Button(button))
-        Assert.Equal("attachment;filename=" & name, b.Disposition)
+        Assert.Equal(name, Net.Http.Headers.ContentDispositionHeaderValue.Parse(b.Disposition).FileNameStar)
         Assert.Equal(Convert.FromHexString(bytes), b.Body)
     End Sub
 

@@ -30,6 +30,15 @@ Public Class RegisterTests
     End Sub
 
     <Fact>
+    Public Sub UserWithoutRightsToAnyTypeGetsThePageWithNoList()
+        Dim b = New Browser().SignIn("reader", "pw4").Open("Default.aspx")
+        Assert.Equal(200, CInt(b.Status))
+        Assert.Empty(b.Options("DropDownList1"))
+        Assert.False(b.Shows("GridView1"))
+        Assert.Equal(200, CInt(b.Open("Default.aspx?id=1").Open(b.Location).Status))
+    End Sub
+
+    <Fact>
     Public Sub ChangingTheTypeListsOutgoingAndInternalDocuments()
         Dim b = Admin().Choose("DropDownList1", "Исходящие")
         Assert.True(b.Shows("GridView2"))

@@ -4,12 +4,14 @@ TRUNCATE login9, login10, usebases, rekv, nast, vx, ish, vnu, fotvx, fotis, fotv
 
 INSERT INTO rekv (nn, naim) VALUES (1, 'Альфа'), (2, 'Бета');
 
--- A group row (parent '0_'), an unrestricted user, a restricted one and one without web access.
+-- A group row (parent '0_'), an unrestricted user, a restricted one, one without web access and one
+-- whose rights (usv 3) grant no type.
 INSERT INTO login9 (key, text, psw, webo, parent, viv, usv, nono) VALUES
     ('g1', 'Канцелярия', '', false, '0_', true, 0, 0),
     ('u1', 'admin', 'pw1', true, 'g1', false, 1, 0),
     ('u2', 'clerk', 'pw2', true, 'g1', true, 2, 0),
-    ('u3', 'blocked', 'pw3', false, 'g1', false, 1, 0);
+    ('u3', 'blocked', 'pw3', false, 'g1', false, 1, 0),
+    ('u4', 'reader', 'pw4', true, 'g1', false, 3, 0);
 INSERT INTO login10 (usv, text, kl) VALUES
     (1, 'Входящая корреспонденция', true), (1, 'Исходящая корреспонденция', true), (1, 'Внутренние документы', true),
     (2, 'Входящая корреспонденция', true), (2, 'Исходящая корреспонденция', true);
@@ -38,7 +40,7 @@ INSERT INTO avxof VALUES (14, 2, 'other-vx.txt', '\x0e01');
 INSERT INTO fotis VALUES (21, 1, 'scan-is.jpg', '\x1501');
 INSERT INTO aisof VALUES (22, 1, 'other-is.txt', '\x1601');
 INSERT INTO fotvnu VALUES (31, 1, 'scan-vnu.jpg', '\x1f01');
-INSERT INTO vnpril VALUES (32, 1, 'pril-vnu.pdf', '\x2001');
+INSERT INTO vnpril VALUES (32, 1, 'Приказ 1, копия.pdf', '\x2001');
 INSERT INTO avnof VALUES (33, 1, 'other-vnu.txt', '\x2101');
 INSERT INTO filevx VALUES (2, '\x0201');
 INSERT INTO fileis VALUES (1, '\x0101');
