@@ -14,20 +14,19 @@ Partial Public Class _Default
         Session("sese") = ""
         Session("dese") = 1
 
-        Dim oii As Decimal
-        Dim oik As String
+        Dim orgNumber As Decimal
 
-        ' These defaults apply when no login9 row matches the user. fuzzy stays True, so an
-        ' unknown user gets the restricted queries. dostup stays "не задан" and is used as the key
+        ' These defaults apply when no login9 row matches the user. restricted stays True, so an
+        ' unknown user gets the restricted queries. groupKey stays "не задан" and is used as the key
         ' in the second lookup.
-        Dim dostup As String = "не задан"
-        Dim fuzzy As Boolean = True
+        Dim groupKey As String = "не задан"
+        Dim restricted As Boolean = True
 
-        oii = 1
+        orgNumber = 1
 
         ' Session("baas") is 1 unless the rekv lookup below finds the organisation, so an
         ' unmatched name leaves it at 1.
-        Session("baas") = oii
+        Session("baas") = orgNumber
 
         Using con As New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
             Dim col1 As New NpgsqlCommand("SELECT parent, viv FROM login9 where text = @usverr;", con)
@@ -36,13 +35,13 @@ Partial Public Class _Default
             con.Open()
             Dim dr1 As NpgsqlDataReader = col1.ExecuteReader
             If dr1.HasRows Then
-                ' With several matching login9 rows, the last row read sets aab, dostup, fuzzy and
-                ' vivas. A NULL in parent or viv makes GetString or GetBoolean throw.
+                ' With several matching login9 rows, the last row read sets aab, groupKey,
+                ' restricted and vivas. A NULL in parent or viv makes GetString or GetBoolean throw.
                 Do While dr1.Read()
                     Console.WriteLine(dr1.GetString(0) & vbTab & dr1.GetBoolean(1))
                     Session("aab") = dr1.GetString(0)
-                    dostup = dr1.GetString(0)
-                    fuzzy = dr1.GetBoolean(1)
+                    groupKey = dr1.GetString(0)
+                    restricted = dr1.GetBoolean(1)
                     Session("vivas") = dr1.GetBoolean(1)
                 Loop
             Else
@@ -53,13 +52,12 @@ Partial Public Class _Default
             ' '0_'. If nothing matches, this method leaves Session("aad") at whatever it held
             ' before.
             col1 = New NpgsqlCommand("SELECT text, parent FROM login9 where key = @dostup and parent = '0_' ;", con)
-            col1.Parameters.AddWithValue("@dostup", dostup)
+            col1.Parameters.AddWithValue("@dostup", groupKey)
             dr1 = col1.ExecuteReader
             If dr1.HasRows Then
                 Do While dr1.Read()
                     Console.WriteLine(dr1.GetString(0) & vbTab & dr1.GetString(1))
                     Session("aad") = dr1.GetString(0)
-                    oik = dr1.GetString(0)
                 Loop
             Else
                 Console.WriteLine("No rows found.")
@@ -92,9 +90,9 @@ Partial Public Class _Default
             ' with it.
             If (DropDownList3.SelectedValue = "Все") Then
 
-                ' When fuzzy is False, every document of the organisation is listed. Otherwise a
-                ' row must have @uusa or @adda in one of pop1 to pop5.
-                If fuzzy = False Then
+                ' When restricted is False, every document of the organisation is listed. Otherwise
+                ' a row must have @uusa or @adda in one of pop1 to pop5.
+                If restricted = False Then
 
                     ' An empty date text becomes 01.01.1900 instead of going to to_date, so blank
                     ' dates still yield a date value. Non-empty text must parse as DD.MM.YYYY, for
@@ -118,7 +116,7 @@ Partial Public Class _Default
             ' "Unfinished" means the completion date text is empty: dsnk0 for vx, datisp0 for ish
             ' and vnu.
             If (DropDownList3.SelectedValue = "Не исполненные") Then
-                If fuzzy = False Then
+                If restricted = False Then
 
                     SqlDataSource1.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dkk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dkk0, 'DD.MM.YYYY') END) AS dkk, to_number(nmestonah, '9999999999') AS nmm FROM vx WHERE dsnk0='' and org= @bassa ORDER BY nom DESC"
                     SqlDataSource2.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dsk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dsk0, 'DD.MM.YYYY') END) AS dsk, to_number(nmestonah, '9999999999') AS nmm FROM ish WHERE datisp0='' and org= @bassa ORDER BY nomis DESC"
@@ -135,7 +133,7 @@ Partial Public Class _Default
 
             ' The control flag is ktr in vx and kon in ish and vnu.
             If (DropDownList3.SelectedValue = "На контроле") Then
-                If fuzzy = False Then
+                If restricted = False Then
 
 
                     SqlDataSource1.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dkk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dkk0, 'DD.MM.YYYY') END) AS dkk, to_number(nmestonah, '9999999999') AS nmm FROM vx WHERE ktr=TRUE and org= @bassa ORDER BY nom DESC"
@@ -155,7 +153,7 @@ Partial Public Class _Default
             ' "Finished" is the negation of the "Не исполненные" test. A NULL in dsnk0 or datisp0
             ' fails both = '' and <> '' in SQL, so such rows appear only under "Все".
             If (DropDownList3.SelectedValue = "Исполненные") Then
-                If fuzzy = False Then
+                If restricted = False Then
 
                     SqlDataSource1.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dkk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dkk0, 'DD.MM.YYYY') END) AS dkk, to_number(nmestonah, '9999999999') AS nmm FROM vx WHERE dsnk0<>'' and org= @bassa ORDER BY nom DESC"
                     SqlDataSource2.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dsk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dsk0, 'DD.MM.YYYY') END) AS dsk, to_number(nmestonah, '9999999999') AS nmm FROM ish WHERE datisp0<>'' and org= @bassa ORDER BY nomis DESC"
@@ -182,9 +180,9 @@ Partial Public Class _Default
         ' binding leaves the previous organisation's values in session.
         Session("organ") = "Yes"
 
-        jurrooo = DropDownList2.SelectedValue
+        orgName = DropDownList2.SelectedValue
 
-        Session("orgaa") = jurrooo
+        Session("orgaa") = orgName
 
 
     End Sub

@@ -11,30 +11,29 @@ Partial Public Class _Default
     ''' </summary>
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim parvv As String
-        Dim magic As Decimal
+        Dim orgNumber As Decimal
         ' These start empty so the sort choice at the end of the method still has a value when the
         ' user is not signed in or no rekv row matches.
-        Dim pizda11 As String = "", pizda22 As String = "", pizda33 As String = "", pizda44 As String = "", pizda55 As String = "", pizda66 As String = ""
-        Dim su9 As String
-        Dim ts As Decimal
-        Dim nvs1, u7, u8 As String
-        Dim u10, rekvedit, filt As String
-        Dim vxoiv3, vxoiv3s, vxoiv3st As Boolean
-        ' u7 keeps this text when login9 has no row for the user. It is then the key used for the
-        ' group lookup.
-        u7 = "не задан"
-        ' vivivi stays True unless login9 says otherwise, so a user with no login9 row gets the
+        Dim pre1 As String = "", pre2 As String = "", pre3 As String = "", pos1 As String = "", pos2 As String = "", pos3 As String = ""
+        Dim rightsId As Decimal
+        Dim defaultOrgName, groupKey As String
+        Dim savedOrgName, filt As String
+        Dim incomingAllowed, outgoingAllowed, internalAllowed As Boolean
+        ' groupKey keeps this text when login9 has no row for the user. It is then the key used for
+        ' the group lookup.
+        groupKey = "не задан"
+        ' restricted stays True unless login9 says otherwise, so a user with no login9 row gets the
         ' restricted lists and the ownership checks.
-        vivivi = True
-        magic = 1
-        ts = 0
-        vxoiv3 = False
-        vxoiv3s = False
-        vxoiv3st = False
+        restricted = True
+        orgNumber = 1
+        rightsId = 0
+        incomingAllowed = False
+        outgoingAllowed = False
+        internalAllowed = False
         vers.Text = "Регистрация документов организации 4.4 версия PostgreSQL (Web клиент)"
         ' The default organisation number is 1. Each later lookup that finds a row overwrites it,
         ' and the last write wins.
-        Session("baas") = magic
+        Session("baas") = orgNumber
         ' Only the exact value "Yes" counts as signed in. Anything else, including an unset key,
         ' shows the sign-in panels.
         If Session("identy") = "Yes" Then
@@ -46,7 +45,7 @@ Partial Public Class _Default
             Panel2.Visible = True
             Using connect As New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
                 ' One login9 row per user name gives the group key (parent), viv (copied to
-                ' vivivi), the rights id usv and nono. If several rows match, the last one read
+                ' restricted), the rights id usv and nono. If several rows match, the last one read
                 ' wins. GetString and GetBoolean throw on NULL, so these columns must be filled.
                 Dim s As String = "SELECT parent, viv, usv, nono FROM login9 where text = @usverr;"
                 Dim dbCmd As New NpgsqlCommand(s, connect)
@@ -57,10 +56,10 @@ Partial Public Class _Default
                     While dataReader.Read()
                         Console.WriteLine(dataReader.GetString(0) & vbTab & dataReader.GetBoolean(1) & vbTab & dataReader.GetDecimal(2) & vbTab & dataReader.GetDecimal(3))
                         Session("aab") = dataReader.GetString(0)
-                        u7 = dataReader.GetString(0)
-                        vivivi = dataReader.GetBoolean(1)
-                        ts = dataReader.GetDecimal(2)
-                        superuni = dataReader.GetDecimal(3)
+                        groupKey = dataReader.GetString(0)
+                        restricted = dataReader.GetBoolean(1)
+                        rightsId = dataReader.GetDecimal(2)
+                        userBaseNumber = dataReader.GetDecimal(3)
                         Session("vivas") = dataReader.GetBoolean(1)
                     End While
                 Else
@@ -69,22 +68,18 @@ Partial Public Class _Default
                 dataReader.Close()
 
                 Using connectf As New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
-                    Dim bba As String
 
                     ' Str gives a leading space for non-negative numbers, for example Str(5) = "
                     ' 5", and Trim removes it. Only rows with vib TRUE count. With no such row,
-                    ' magic keeps its earlier value.
-                    Dim cmd As New NpgsqlCommand("SELECT nono, naim, vib, nn FROM usebases WHERE vib=TRUE and nono=" & Trim(Str(superuni)), connectf)
+                    ' orgNumber keeps its earlier value.
+                    Dim cmd As New NpgsqlCommand("SELECT nono, naim, vib, nn FROM usebases WHERE vib=TRUE and nono=" & Trim(Str(userBaseNumber)), connectf)
                     connectf.Open()
-                    Dim rrr As Decimal = 0
                     Dim rd As NpgsqlDataReader = cmd.ExecuteReader()
                     If rd.HasRows Then
                         While rd.Read()
                             Console.WriteLine(rd.GetDecimal(0) & vbTab & rd.GetString(1) & vbTab & rd.GetBoolean(2) & vbTab & rd.GetDecimal(3))
-                            bba = rd.GetString(1)
-                            su9 = rd.GetDecimal(3)
-                            magic = rd.GetDecimal(3)
-                            Session("baas") = magic
+                            orgNumber = rd.GetDecimal(3)
+                            Session("baas") = orgNumber
                         End While
                     End If
                     rd.Close() : connectf.Close()
@@ -95,13 +90,12 @@ Partial Public Class _Default
                 ' every ownership check. With no such row, aad keeps its earlier session value.
                 Dim s0 As String = "SELECT text, parent FROM login9 where key = @key and parent = '0_' ;"
                 dbCmd = New NpgsqlCommand(s0, connect)
-                dbCmd.Parameters.AddWithValue("@key", u7)
+                dbCmd.Parameters.AddWithValue("@key", groupKey)
                 dataReader = dbCmd.ExecuteReader()
                 If dataReader.HasRows = True Then
                     While dataReader.Read()
                         Console.WriteLine(dataReader.GetString(0) & vbTab & dataReader.GetString(1))
                         Session("aad") = Trim(dataReader.GetString(0))
-                        u8 = dataReader.GetString(0)
                     End While
                 Else
                     Console.WriteLine("No rows found.")
@@ -111,39 +105,39 @@ Partial Public Class _Default
                 ' login10 holds one row per rights id and correspondence type. kl grants that
                 ' type. With no row the flag stays False, and the type is taken out of
                 ' DropDownList1 below.
-                Dim jjf1 As String = "SELECT text, kl FROM login10 where usv = " & Str(ts) & " and text='Входящая корреспонденция' ;"
+                Dim jjf1 As String = "SELECT text, kl FROM login10 where usv = " & Str(rightsId) & " and text='Входящая корреспонденция' ;"
                 dbCmd = New NpgsqlCommand(jjf1, connect)
                 dataReader = dbCmd.ExecuteReader()
                 If dataReader.HasRows = True Then
                     While dataReader.Read()
                         Console.WriteLine(dataReader.GetString(0) & vbTab & dataReader.GetBoolean(1))
-                        vxoiv3 = dataReader.GetBoolean(1)
+                        incomingAllowed = dataReader.GetBoolean(1)
                     End While
                 Else
                     Console.WriteLine("No rows found.")
                 End If
                 dataReader.Close()
 
-                Dim jjf2 As String = "SELECT text, kl FROM login10 where usv = " & Str(ts) & " and text='Исходящая корреспонденция' ;"
+                Dim jjf2 As String = "SELECT text, kl FROM login10 where usv = " & Str(rightsId) & " and text='Исходящая корреспонденция' ;"
                 dbCmd = New NpgsqlCommand(jjf2, connect)
                 dataReader = dbCmd.ExecuteReader()
                 If dataReader.HasRows = True Then
                     While dataReader.Read()
                         Console.WriteLine(dataReader.GetString(0) & vbTab & dataReader.GetBoolean(1))
-                        vxoiv3s = dataReader.GetBoolean(1)
+                        outgoingAllowed = dataReader.GetBoolean(1)
                     End While
                 Else
                     Console.WriteLine("No rows found.")
                 End If
                 dataReader.Close()
 
-                Dim jjf3 As String = "SELECT text, kl FROM login10 where usv = " & Str(ts) & " and text='Внутренние документы' ;"
+                Dim jjf3 As String = "SELECT text, kl FROM login10 where usv = " & Str(rightsId) & " and text='Внутренние документы' ;"
                 dbCmd = New NpgsqlCommand(jjf3, connect)
                 dataReader = dbCmd.ExecuteReader()
                 If dataReader.HasRows = True Then
                     While dataReader.Read()
                         Console.WriteLine(dataReader.GetString(0) & vbTab & dataReader.GetBoolean(1))
-                        vxoiv3st = dataReader.GetBoolean(1)
+                        internalAllowed = dataReader.GetBoolean(1)
                     End While
                 Else
                     Console.WriteLine("No rows found.")
@@ -152,16 +146,16 @@ Partial Public Class _Default
 
                 ' Items are removed on every load. The names must match exactly, because the same
                 ' strings select the type blocks further down.
-                If vxoiv3 = False Then : DropDownList1.Items.Remove("Входящие") : End If
-                If vxoiv3s = False Then : DropDownList1.Items.Remove("Исходящие") : End If
-                If vxoiv3st = False Then : DropDownList1.Items.Remove("Внутренние") : End If
-                rekvedit = Session("orgaa")
+                If incomingAllowed = False Then : DropDownList1.Items.Remove("Входящие") : End If
+                If outgoingAllowed = False Then : DropDownList1.Items.Remove("Исходящие") : End If
+                If internalAllowed = False Then : DropDownList1.Items.Remove("Внутренние") : End If
+                savedOrgName = Session("orgaa")
 
                 ' The saved organisation is restored only on first load, so a choice made on
                 ' postback is not overwritten. Values of one character or less are ignored.
                 If IsPostBack = False Then
-                    If Len(Trim(rekvedit)) > 1 Then
-                        DropDownList2.SelectedValue = rekvedit
+                    If Len(Trim(savedOrgName)) > 1 Then
+                        DropDownList2.SelectedValue = savedOrgName
                     End If
                 End If
                 dataReader.Close()
@@ -169,47 +163,45 @@ Partial Public Class _Default
                 ' Session("babba") = 1 records that a default organisation was already picked in
                 ' this session. Until then the pick repeats on every load.
                 If Session("babba") <> 1 Then
-                    Dim bbbb As Decimal = 0
+                    Dim needsDefaultOrg As Decimal = 0
                     ' Only the existence of a rekv row with nn = 1 is tested. When that row
                     ' exists, no default is picked here.
                     Dim s111 As String = "SELECT nn,pre1,pre2,pre3,pos1,pos2,pos3 FROM rekv where nn=1 ;"
                     dbCmd = New NpgsqlCommand(s111, connect)
                     dataReader = dbCmd.ExecuteReader()
                     If dataReader.HasRows = True Then
-                        bbbb = 0
+                        needsDefaultOrg = 0
                     Else
-                        bbbb = 1
+                        needsDefaultOrg = 1
                     End If
                     dataReader.Close()
-                    If bbbb = 1 Then
-                        ' Rows arrive with the highest nn first. Each row whose name is longer
-                        ' than one character overwrites the selection, so the lowest such nn is
-                        ' read last and wins. magic and Session("baas") end at the nn of the last
-                        ' row read.
+                    If needsDefaultOrg = 1 Then
+                        ' Rows arrive with the highest nn first. Each row whose name is longer than
+                        ' one character overwrites the selection, so the lowest such nn is read last
+                        ' and wins. orgNumber and Session("baas") end at the nn of the last row
+                        ' read.
                         Dim b11 As String = "SELECT nn,pre1,pre2,pre3,pos1,pos2,pos3,naim FROM rekv ORDER BY nn DESC;"
                         dbCmd = New NpgsqlCommand(b11, connect)
                         dataReader = dbCmd.ExecuteReader()
                         If dataReader.HasRows Then
                             While dataReader.Read()
                                 Console.WriteLine(dataReader.GetDecimal(0) & vbTab & dataReader.GetString(1) & vbTab & dataReader.GetString(2) & vbTab & dataReader.GetString(3) & vbTab & dataReader.GetString(4) & vbTab & dataReader.GetString(5) & vbTab & dataReader.GetString(6) & vbTab & dataReader.GetString(7))
-                                magic = dataReader.GetDecimal(0) : Session("baas") = magic
+                                orgNumber = dataReader.GetDecimal(0) : Session("baas") = orgNumber
                                 If IsPostBack = False Then
                                     If Len(Trim(dataReader.GetString(7))) > 1 Then
-                                        nvs1 = dataReader.GetString(7)
-                                        u10 = dataReader.GetDecimal(0)
-                                        DropDownList2.SelectedValue = nvs1
+                                        defaultOrgName = dataReader.GetString(7)
+                                        DropDownList2.SelectedValue = defaultOrgName
                                         Session("babba") = 1
-                                        jurrooo = dataReader.GetString(7)
-                                        Session("orgaa") = jurrooo
+                                        orgName = dataReader.GetString(7)
+                                        Session("orgaa") = orgName
                                     End If
                                 End If
                             End While
                         Else
                             ' An empty rekv table leaves the organisation number at 0.
-                            magic = 0 : Session("baas") = 0
+                            orgNumber = 0 : Session("baas") = 0
                         End If
                         dataReader.Close()
-                        bbbb = 0
                     End If
                 End If
 
@@ -222,8 +214,8 @@ Partial Public Class _Default
                 If dataReader.HasRows = True Then
                     While dataReader.Read()
                         Console.WriteLine(dataReader.GetDecimal(0) & vbTab & dataReader.GetString(1) & vbTab & dataReader.GetString(2) & vbTab & dataReader.GetString(3) & vbTab & dataReader.GetString(4) & vbTab & dataReader.GetString(5) & vbTab & dataReader.GetString(6))
-                        Session("baas") = dataReader.GetDecimal(0) : magic = dataReader.GetDecimal(0)
-                        pizda11 = dataReader.GetString(1) : pizda22 = dataReader.GetString(2) : pizda33 = dataReader.GetString(3) : pizda44 = dataReader.GetString(4) : pizda55 = dataReader.GetString(5) : pizda66 = dataReader.GetString(6)
+                        Session("baas") = dataReader.GetDecimal(0) : orgNumber = dataReader.GetDecimal(0)
+                        pre1 = dataReader.GetString(1) : pre2 = dataReader.GetString(2) : pre3 = dataReader.GetString(3) : pos1 = dataReader.GetString(4) : pos2 = dataReader.GetString(5) : pos3 = dataReader.GetString(6)
                     End While
                 Else
                     Console.WriteLine("No rows found.")
@@ -235,13 +227,13 @@ Partial Public Class _Default
                 ' matches, the dropdown's values stay.
                 Dim ss1 As String = "SELECT nn,pre1,pre2,pre3,pos1,pos2,pos3 FROM rekv where naim=@naim;"
                 dbCmd = New NpgsqlCommand(ss1, connect)
-                dbCmd.Parameters.AddWithValue("@naim", Trim(rekvedit))
+                dbCmd.Parameters.AddWithValue("@naim", Trim(savedOrgName))
                 dataReader = dbCmd.ExecuteReader()
                 If dataReader.HasRows = True Then
                     While dataReader.Read()
                         Console.WriteLine(dataReader.GetDecimal(0) & vbTab & dataReader.GetString(1) & vbTab & dataReader.GetString(2) & vbTab & dataReader.GetString(3) & vbTab & dataReader.GetString(4) & vbTab & dataReader.GetString(5) & vbTab & dataReader.GetString(6))
-                        Session("baas") = dataReader.GetDecimal(0) : magic = dataReader.GetDecimal(0)
-                        pizda11 = dataReader.GetString(1) : pizda22 = dataReader.GetString(2) : pizda33 = dataReader.GetString(3) : pizda44 = dataReader.GetString(4) : pizda55 = dataReader.GetString(5) : pizda66 = dataReader.GetString(6)
+                        Session("baas") = dataReader.GetDecimal(0) : orgNumber = dataReader.GetDecimal(0)
+                        pre1 = dataReader.GetString(1) : pre2 = dataReader.GetString(2) : pre3 = dataReader.GetString(3) : pos1 = dataReader.GetString(4) : pos2 = dataReader.GetString(5) : pos3 = dataReader.GetString(6)
                     End While
                 Else
                     Console.WriteLine("No rows found.")
@@ -287,20 +279,20 @@ Partial Public Class _Default
             ' "?if=7" gives "if=". Only "id=", "if=", "ip=" and "ig=" are acted on below. With no
             ' "=" in the URL, DAC is empty and matches none of them.
             Dim DAC As String = Right(Left(CurrentWebAddress, AA), 3)
-            Dim jura0 As String = Session("jura0")
+            Dim savedType As String = Session("jura0")
             ' On first load, the stored type is restored only when it is one of the three known
             ' names.
             If IsPostBack = False Then
-                If jura0 = "Входящие" Or jura0 = "Исходящие" Or jura0 = "Внутренние" Then
-                    DropDownList1.SelectedValue = jura0
+                If savedType = "Входящие" Or savedType = "Исходящие" Or savedType = "Внутренние" Then
+                    DropDownList1.SelectedValue = savedType
                 End If
             Else
                 ' On postback with a type other than the one in Session("jura0"), the key named by
                 ' DAC is set to 0. Each stored id belongs to one table only. An unchanged type
                 ' leaves every key as it is.
-                If jura0 = DropDownList1.SelectedValue Then
+                If savedType = DropDownList1.SelectedValue Then
                 Else
-                    If jura0 = "Входящие" Or jura0 = "Исходящие" Or jura0 = "Внутренние" Then
+                    If savedType = "Входящие" Or savedType = "Исходящие" Or savedType = "Внутренние" Then
                         If DAC = "id=" Then Session("nini") = 0
                         If DAC = "if=" Then Session("nfnf") = 0
                         If DAC = "ip=" Then Session("nfnfp") = 0
@@ -435,10 +427,10 @@ Partial Public Class _Default
                     ' A new link replaces any earlier file choice. All three file keys are cleared
                     ' first, so only the key named by DAC can be non-zero after this request.
                     Session("nfnf") = 0 : Session("nfnfp") = 0 : Session("nfnfg") = 0
-                    ' When vivivi is False, the number from the link is stored with no ownership
+                    ' When restricted is False, the number from the link is stored with no ownership
                     ' check. This matches the lists below, which are not filtered by pop1 to pop5
                     ' in that case.
-                    If vivivi = False Then
+                    If restricted = False Then
                         If DAC = "id=" Then Session("nini") = CInt(parvv)
                         If DAC = "if=" Then Session("nfnf") = CInt(parvv)
                         If DAC = "ip=" Then Session("nfnfp") = CInt(parvv)
@@ -698,7 +690,7 @@ Partial Public Class _Default
                     ' reads no "ip=" key.
                     Session("nfnf") = 0 : Session("nfnfg") = 0
 
-                    If vivivi = False Then
+                    If restricted = False Then
                         If DAC = "id=" Then Session("nini") = CInt(parvv)
                         If DAC = "if=" Then Session("nfnf") = CInt(parvv)
                         If DAC = "ig=" Then Session("nfnfg") = CInt(parvv)
@@ -920,7 +912,7 @@ Partial Public Class _Default
                     ' As for incoming records, all three file keys are cleared before the one
                     ' named by DAC is set.
                     Session("nfnf") = 0 : Session("nfnfp") = 0 : Session("nfnfg") = 0
-                    If vivivi = False Then
+                    If restricted = False Then
                         If DAC = "id=" Then Session("nini") = CInt(parvv)
                         If DAC = "if=" Then Session("nfnf") = CInt(parvv)
                         If DAC = "ip=" Then Session("nfnfp") = CInt(parvv)
@@ -1069,7 +1061,7 @@ Partial Public Class _Default
             ' unset key compares equal to "" in VB, so it also takes this branch.
             If Session("serr") = "" Then
                 If DropDownList3.SelectedValue = "Все" Then
-                    If vivivi = False Then
+                    If restricted = False Then
                         ' Dates are stored as 'DD.MM.YYYY' text. Blank dates are given 01.01.1900
                         ' so to_date never gets '' and blanks sort before every real date. nmm
                         ' reads nmestonah as a number of up to ten digits for the numeric sort
@@ -1091,7 +1083,7 @@ Partial Public Class _Default
                 ' for outgoing and internal ones. Columns must hold '' rather than NULL for this
                 ' test to match.
                 If DropDownList3.SelectedValue = "Не исполненные" Then
-                    If vivivi = False Then
+                    If restricted = False Then
                         SqlDataSource1.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dkk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dkk0, 'DD.MM.YYYY') END) AS dkk, to_number(nmestonah, '9999999999') AS nmm FROM vx WHERE dsnk0='' and org= @bassa ORDER BY nom DESC"
                         SqlDataSource2.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dsk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dsk0, 'DD.MM.YYYY') END) AS dsk, to_number(nmestonah, '9999999999') AS nmm FROM ish WHERE datisp0='' and org= @bassa ORDER BY nomis DESC"
                         SqlDataSource3.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dsk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dsk0, 'DD.MM.YYYY') END) AS dsk, to_number(nmestonah, '9999999999') AS nmm FROM vnu WHERE datisp0='' and org= @bassa ORDER BY nomis DESC"
@@ -1105,7 +1097,7 @@ Partial Public Class _Default
                 ' "На контроле" tests ktr for incoming records and kon for outgoing and internal
                 ' ones.
                 If DropDownList3.SelectedValue = "На контроле" Then
-                    If vivivi = False Then
+                    If restricted = False Then
                         SqlDataSource1.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dkk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dkk0, 'DD.MM.YYYY') END) AS dkk, to_number(nmestonah, '9999999999') AS nmm FROM vx WHERE ktr=TRUE and org= @bassa ORDER BY nom DESC"
                         SqlDataSource2.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dsk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dsk0, 'DD.MM.YYYY') END) AS dsk, to_number(nmestonah, '9999999999') AS nmm FROM ish WHERE kon=TRUE and org= @bassa ORDER BY nomis DESC"
                         SqlDataSource3.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dsk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dsk0, 'DD.MM.YYYY') END) AS dsk, to_number(nmestonah, '9999999999') AS nmm FROM vnu WHERE kon=TRUE and org= @bassa ORDER BY nomis DESC"
@@ -1119,7 +1111,7 @@ Partial Public Class _Default
                 ' "Исполненные" is the reverse of the unexecuted test: the same date column is
                 ' non-empty.
                 If DropDownList3.SelectedValue = "Исполненные" Then
-                    If vivivi = False Then
+                    If restricted = False Then
                         SqlDataSource1.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dkk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dkk0, 'DD.MM.YYYY') END) AS dkk, to_number(nmestonah, '9999999999') AS nmm FROM vx WHERE dsnk0<>'' and org= @bassa ORDER BY nom DESC"
                         SqlDataSource2.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dsk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dsk0, 'DD.MM.YYYY') END) AS dsk, to_number(nmestonah, '9999999999') AS nmm FROM ish WHERE datisp0<>'' and org= @bassa ORDER BY nomis DESC"
                         SqlDataSource3.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dsk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dsk0, 'DD.MM.YYYY') END) AS dsk, to_number(nmestonah, '9999999999') AS nmm FROM vnu WHERE datisp0<>'' and org= @bassa ORDER BY nomis DESC"
@@ -1131,7 +1123,7 @@ Partial Public Class _Default
                 End If
 
             Else
-                If vivivi = False Then
+                If restricted = False Then
 
                     ' position returns 0 when @serch does not occur, so "> 0" is a case-sensitive
                     ' substring match. Each table searches its own set of columns. Adding a column
@@ -1163,21 +1155,21 @@ Partial Public Class _Default
         ' grid sorts by the numeric nmm, so 9 comes before 10. Otherwise it sorts nmestonah as
         ' text, where "10" comes before "9". The blank defaults at the top send this to nmm when
         ' no rekv row matched or the user is not signed in.
-        If Len(Trim(pizda11)) = 0 And Len(Trim(pizda44)) = 0 Then
+        If Len(Trim(pre1)) = 0 And Len(Trim(pos1)) = 0 Then
             GridView1.Columns.Item(1).SortExpression = "nmm"
         Else
             GridView1.Columns.Item(1).SortExpression = "nmestonah"
         End If
 
         ' Same rule for the outgoing grid, using pre2 and pos2.
-        If Len(Trim(pizda22)) = 0 And Len(Trim(pizda55)) = 0 Then
+        If Len(Trim(pre2)) = 0 And Len(Trim(pos2)) = 0 Then
             GridView2.Columns.Item(1).SortExpression = "nmm"
         Else
             GridView2.Columns.Item(1).SortExpression = "nmestonah"
         End If
 
         ' Same rule for the internal grid, using pre3 and pos3.
-        If Len(Trim(pizda33)) = 0 And Len(Trim(pizda66)) = 0 Then
+        If Len(Trim(pre3)) = 0 And Len(Trim(pos3)) = 0 Then
             GridView3.Columns.Item(1).SortExpression = "nmm"
         Else
             GridView3.Columns.Item(1).SortExpression = "nmestonah"

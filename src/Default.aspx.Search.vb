@@ -30,7 +30,7 @@ Partial Public Class _Default
         Session("serr") = searchtext & ""
         ' False leaves the search open to every row of the organisation; True also requires a
         ' match on the pop columns.
-        If Not vivivi Then
+        If Not restricted Then
             ' The search text goes in as @serch rather than into the SQL string. position('' in
             ' col) is 1 in PostgreSQL, so an emptied search matches every row of @bassa that has a
             ' non-null searched column. Empty date strings become 01.01.1900 so to_date never sees

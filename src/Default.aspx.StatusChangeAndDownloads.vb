@@ -21,17 +21,16 @@ Partial Public Class _Default
     ''' user's own documents.
     ''' </summary>
     Protected Sub DropDownList3_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles DropDownList3.SelectedIndexChanged
-        Dim bd As Decimal
-        Dim kod As String
+        Dim orgNumber As Decimal
         ' This default becomes the key of the second lookup when the user has no login9 row.
-        Dim name As String = "не задан"
+        Dim groupKey As String = "не задан"
         ' Starts True, so a user with no login9 row gets the restricted lists rather than the full
         ' ones.
-        Dim stream As Boolean = True
+        Dim restricted As Boolean = True
         ' Session("baas") holds 1 unless the rekv lookup below finds a row for the value chosen in
         ' DropDownList2.
-        bd = 1
-        Session("baas") = bd
+        orgNumber = 1
+        Session("baas") = orgNumber
         Session("serr") = ""
 
         Dim connString As String = GetConnectionStringByName("DefaultConnection")
@@ -49,8 +48,8 @@ Partial Public Class _Default
                     ' Console output does not reach the HTTP response.
                     Console.WriteLine(DR.GetString(0) & vbTab & DR.GetBoolean(1))
                     Session("aab") = DR.GetString(0)
-                    name = DR.GetString(0)
-                    stream = DR.GetBoolean(1)
+                    groupKey = DR.GetString(0)
+                    restricted = DR.GetBoolean(1)
                     Session("vivas") = DR.GetBoolean(1)
                 Loop
             Else
@@ -61,13 +60,12 @@ Partial Public Class _Default
             ' is '0_'. Its text goes to Session("aad"). With no match, Session("aad") keeps
             ' whatever an earlier request stored.
             command = New npgsqlCommand("SELECT text, parent FROM login9 where key = @key and parent = '0_' ;", conn)
-            command.Parameters.AddWithValue("key", name)
+            command.Parameters.AddWithValue("key", groupKey)
             DR = command.ExecuteReader
             If DR.HasRows Then
                 Do While DR.Read
                     Console.WriteLine(DR.GetString(0) & vbTab & DR.GetString(1))
                     Session("aad") = DR.GetString(0)
-                    kod = DR.GetString(0)
                 Loop
             Else
                 Console.WriteLine("No rows found.")
@@ -94,11 +92,11 @@ Partial Public Class _Default
             ' the list item values exactly. A value matching none leaves the select commands as
             ' they were.
             If DropDownList3.SelectedValue = "Все" Then
-                If Not stream Then
+                If Not restricted Then
                     ' Dates are stored as DD.MM.YYYY text. CASE turns an empty date text into
-                    ' 01.01.1900, so to_date never gets an empty string and undated rows sort as
-                    ' the oldest. nmm is nmestonah read as a number of up to ten digits, so it
-                    ' sorts numerically rather than as text. With stream False, every document of
+                    ' 01.01.1900, so to_date never gets an empty string and undated rows sort as the
+                    ' oldest. nmm is nmestonah read as a number of up to ten digits, so it sorts
+                    ' numerically rather than as text. With restricted False, every document of
                     ' organisation @bassa is listed.
                     SqlDataSource1.SelectCommand = "SELECT *, " & _
                    "(CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, " & _
@@ -137,7 +135,7 @@ Partial Public Class _Default
             ' Open documents: incoming ones (vx) have an empty dsnk0, outgoing and internal ones
             ' an empty datisp0.
             If DropDownList3.SelectedValue = "Не исполненные" Then
-                If Not stream Then
+                If Not restricted Then
                     SqlDataSource1.SelectCommand = "SELECT *, " & _
                    "(CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, " & _
                    "(CASE WHEN  dkk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dkk0, 'DD.MM.YYYY') END) AS dkk, " & _
@@ -170,7 +168,7 @@ Partial Public Class _Default
             End If
             ' Under control: vx uses the ktr flag, ish and vnu use the kon flag.
             If DropDownList3.SelectedValue = "На контроле" Then
-                If Not stream Then
+                If Not restricted Then
                     SqlDataSource1.SelectCommand = "SELECT *, " & _
                    "(CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, " & _
                    "(CASE WHEN  dkk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dkk0, 'DD.MM.YYYY') END) AS dkk, " & _
@@ -204,7 +202,7 @@ Partial Public Class _Default
             ' Done is the complement of the open filter, with the same date column non-empty. A
             ' NULL in that column matches neither filter, so such a row appears only under "Все".
             If DropDownList3.SelectedValue = "Исполненные" Then
-                If Not stream Then
+                If Not restricted Then
                     SqlDataSource1.SelectCommand = "SELECT *, " & _
                    "(CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, " & _
                    "(CASE WHEN  dkk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dkk0, 'DD.MM.YYYY') END) AS dkk, " & _

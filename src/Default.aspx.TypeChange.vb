@@ -53,17 +53,16 @@ Partial Class _Default
         Panel4.Visible = False
         Panel5.Visible = False
         Panel6.Visible = False
-        Dim addd As String
-        Dim aab As String = "не задан"
-        ' The defaults hold when no login9 row matches the user. Then aab stays "не задан" and
+        Dim groupKey As String = "не задан"
+        ' The defaults hold when no login9 row matches the user. Then groupKey stays "не задан" and
         ' feeds the second query as its key, and Session("aab") and Session("vivas") are not
         ' written at all.
-        Dim vivas As Boolean = True
-        Dim baas As Decimal
+        Dim restricted As Boolean = True
+        Dim orgNumber As Decimal
         ' Session("baas") is set to 1 before the rekv lookup. If no rekv row matches
         ' DropDownList2, 1 remains the value.
-        baas = 1
-        Session("baas") = baas
+        orgNumber = 1
+        Session("baas") = orgNumber
         Dim conn As NpgsqlConnection = New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
         Try
             Dim sql As String = "SELECT parent, viv FROM login9 where text = @text;"
@@ -78,8 +77,8 @@ Partial Class _Default
                 While reader.Read
                     Console.WriteLine(reader.GetString(0) & vbTab & reader.GetBoolean(1))
                     Session("aab") = reader.GetString(0)
-                    aab = reader.GetString(0)
-                    vivas = reader.GetBoolean(1)
+                    groupKey = reader.GetString(0)
+                    restricted = reader.GetBoolean(1)
                     Session("vivas") = reader.GetBoolean(1)
                 End While
             Else
@@ -87,17 +86,15 @@ Partial Class _Default
             End If
             reader.Close()
             ' This lookup must follow the first one because its key is the parent read there. Only
-            ' rows whose parent is '0_' count. With no match, Session("aad") is not written and
-            ' addd stays Nothing.
+            ' rows whose parent is '0_' count. With no match, Session("aad") is not written.
             sql = "SELECT text, parent FROM login9 where key = @key and parent = '0_' ;"
             cmd = New NpgsqlCommand(sql, conn)
-            cmd.Parameters.AddWithValue("@key", If(aab, ""))
+            cmd.Parameters.AddWithValue("@key", If(groupKey, ""))
             reader = cmd.ExecuteReader()
             If reader.HasRows() Then
                 While reader.Read
                     Console.WriteLine(reader.GetString(0) & vbTab & reader.GetString(1))
                     Session("aad") = reader.GetString(0)
-                    addd = reader.GetString(0)
 
                 End While
             Else
@@ -128,8 +125,8 @@ Partial Class _Default
             If DropDownList3.SelectedValue = "Все" Then
                 ' A viv of False shows every row of the organisation. Otherwise the list is cut to
                 ' rows where one of pop1 to pop5 equals @uusa or @adda. A user with no login9 row
-                ' keeps vivas True, so they get this narrower view.
-                If vivas = False Then
+                ' keeps restricted True, so they get this narrower view.
+                If restricted = False Then
                     ' This method never binds @bassa, @uusa or @adda, so each data source must
                     ' supply them itself. An empty datt0, dkk0 or dsk0 becomes 01.01.1900 instead
                     ' of reaching to_date. Any other value must match DD.MM.YYYY. nmm turns
@@ -145,7 +142,7 @@ Partial Class _Default
             End If
             If DropDownList3.SelectedValue = "Не исполненные" Then
 
-                If vivas = False Then
+                If restricted = False Then
                     ' The status columns differ by table. In vx, not done means dsnk0 is empty,
                     ' while ish and vnu test datisp0. Keep the three lines in step when changing
                     ' one.
@@ -160,7 +157,7 @@ Partial Class _Default
             End If
             If DropDownList3.SelectedValue = "На контроле" Then
 
-                If vivas = False Then
+                If restricted = False Then
                     ' Being under control is ktr in vx but kon in ish and vnu.
                     SqlDataSource1.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dkk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dkk0, 'DD.MM.YYYY') END) AS dkk, to_number(nmestonah, '9999999999') AS nmm FROM vx WHERE ktr=TRUE and org= @bassa ORDER BY nom DESC"
                     SqlDataSource2.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dsk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dsk0, 'DD.MM.YYYY') END) AS dsk, to_number(nmestonah, '9999999999') AS nmm FROM ish WHERE kon=TRUE and org= @bassa ORDER BY nomis DESC"
@@ -173,7 +170,7 @@ Partial Class _Default
             End If
             If DropDownList3.SelectedValue = "Исполненные" Then
 
-                If vivas = False Then
+                If restricted = False Then
                     ' Done is the exact opposite of not done, a non-empty dsnk0 or datisp0. Every
                     ' row therefore falls into exactly one of the two.
                     SqlDataSource1.SelectCommand = "SELECT *, (CASE WHEN  datt0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(datt0, 'DD.MM.YYYY') END) AS datt, (CASE WHEN  dkk0='' THEN to_date('01.01.1900', 'DD.MM.YYYY') ELSE to_date(dkk0, 'DD.MM.YYYY') END) AS dkk, to_number(nmestonah, '9999999999') AS nmm FROM vx WHERE dsnk0<>'' and org= @bassa ORDER BY nom DESC"

@@ -7,14 +7,14 @@ Partial Class _Default
     ''' False and 0D and lose their values between postbacks. Anything that must survive a postback
     ''' has to be stored outside the page object.
     ''' </summary>
-    Private jurrooo As String
-    Private vivivi As Boolean
+    Private orgName As String
+    Private restricted As Boolean
     Private searchtext As String
     ''' <summary>
-    ''' As a Decimal, superuni starts at exact zero, not Nothing, so a check for "not yet set"
+    ''' As a Decimal, userBaseNumber starts at exact zero, not Nothing, so a check for "not yet set"
     ''' cannot tell it apart from a real zero.
     ''' </summary>
-    Private superuni As Decimal
+    Private userBaseNumber As Decimal
 
 #End Region
 
