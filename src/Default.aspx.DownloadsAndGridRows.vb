@@ -33,7 +33,6 @@ Partial Public Class _Default
             If dr.HasRows Then
                 While dr.Read()
                     Console.WriteLine(dr.GetBoolean(0))
-                    Dim TMK As Boolean = dr.GetBoolean(0)
                 End While
             Else
                 Console.WriteLine("No rows found.")
@@ -58,13 +57,6 @@ Partial Public Class _Default
                         ' A null foto0 only logs, and the loop moves on to the next matching row.
                         Console.WriteLine("{0} is unavailable.", FileName)
                     Else
-                        Dim found As Integer
-                        ' For example, "scan.pdf" gives found = 5 and fl = Right(name, 8 - 5) =
-                        ' "pdf". A name with no dot gives found = 0, and fl is the whole name.
-                        found = InStrRev(Trim(FileName), ".")
-                        Dim fl As String
-                        fl = Right(Trim(FileName), Len(Trim(FileName)) - found)
-
                         ' Clear drops page markup already buffered, so the body carries only the
                         ' file bytes.
                         Response.Clear()
@@ -124,7 +116,6 @@ Partial Public Class _Default
             If dr.HasRows Then
                 While dr.Read()
                     Console.WriteLine(dr.GetBoolean(0))
-                    Dim TMK As Boolean = dr.GetBoolean(0)
                 End While
             Else
                 Console.WriteLine("No rows found.")
@@ -143,11 +134,6 @@ Partial Public Class _Default
                     If dr.IsDBNull(0) Then
                         Console.WriteLine("{0} is unavailable.", FileName)
                     Else
-                        Dim found As Integer
-                        found = InStrRev(Trim(FileName), ".")
-                        Dim fl As String
-                        fl = Right(Trim(FileName), Len(Trim(FileName)) - found)
-
                         Response.Clear()
                         Response.Buffer = True
                         Response.ContentType = "application/octet-stream"
@@ -194,7 +180,6 @@ Partial Public Class _Default
             If dr.HasRows Then
                 While dr.Read()
                     Console.WriteLine(dr.GetBoolean(0))
-                    Dim TMK As Boolean = dr.GetBoolean(0)
                 End While
             Else
                 Console.WriteLine("No rows found.")
@@ -212,11 +197,6 @@ Partial Public Class _Default
                     If dr.IsDBNull(0) Then
                         Console.WriteLine("{0} is unavailable.", FileName)
                     Else
-                        Dim found As Integer
-                        found = InStrRev(Trim(FileName), ".")
-                        Dim fl As String
-                        fl = Right(Trim(FileName), Len(Trim(FileName)) - found)
-
                         Response.Clear()
                         Response.Buffer = True
                         Response.ContentType = "application/octet-stream"
@@ -263,7 +243,6 @@ Partial Public Class _Default
             If dr.HasRows Then
                 While dr.Read()
                     Console.WriteLine(dr.GetBoolean(0))
-                    Dim TMK As Boolean = dr.GetBoolean(0)
                 End While
             Else
                 Console.WriteLine("No rows found.")
@@ -281,11 +260,6 @@ Partial Public Class _Default
                     If dr.IsDBNull(0) Then
                         Console.WriteLine("{0} is unavailable.", FileName)
                     Else
-                        Dim found As Integer
-                        found = InStrRev(Trim(FileName), ".")
-                        Dim fl As String
-                        fl = Right(Trim(FileName), Len(Trim(FileName)) - found)
-
                         Response.Clear()
                         Response.Buffer = True
                         Response.ContentType = "application/octet-stream"
@@ -331,7 +305,6 @@ Partial Public Class _Default
             If dr.HasRows Then
                 While dr.Read()
                     Console.WriteLine(dr.GetBoolean(0))
-                    Dim TMK As Boolean = dr.GetBoolean(0)
                 End While
             Else
                 Console.WriteLine("No rows found.")
@@ -365,11 +338,6 @@ Partial Public Class _Default
                     If dr.IsDBNull(0) Then
                         Console.WriteLine("{0} is unavailable.", FileName)
                     Else
-                        Dim found As Integer
-                        found = InStrRev(Trim(FileName), ".")
-                        Dim fl As String
-                        fl = Right(Trim(FileName), Len(Trim(FileName)) - found)
-
                         Response.Clear()
                         Response.Buffer = True
                         Response.ContentType = "application/octet-stream"
@@ -415,7 +383,6 @@ Partial Public Class _Default
             If dr.HasRows Then
                 While dr.Read()
                     Console.WriteLine(dr.GetBoolean(0))
-                    Dim TMK As Boolean = dr.GetBoolean(0)
                 End While
             Else
                 Console.WriteLine("No rows found.")
@@ -445,11 +412,6 @@ Partial Public Class _Default
                     If dr.IsDBNull(0) Then
                         Console.WriteLine("{0} is unavailable.", FileName)
                     Else
-                        Dim found As Integer
-                        found = InStrRev(Trim(FileName), ".")
-                        Dim fl As String
-                        fl = Right(Trim(FileName), Len(Trim(FileName)) - found)
-
                         Response.Clear()
                         Response.Buffer = True
                         Response.ContentType = "application/octet-stream"
@@ -492,7 +454,6 @@ Partial Public Class _Default
             If dr.HasRows Then
                 While dr.Read()
                     Console.WriteLine(dr.GetBoolean(0))
-                    Dim TMK As Boolean = dr.GetBoolean(0)
                 End While
             Else
                 Console.WriteLine("No rows found.")
@@ -522,11 +483,6 @@ Partial Public Class _Default
                     If dr.IsDBNull(0) Then
                         Console.WriteLine("{0} is unavailable.", FileName)
                     Else
-                        Dim found As Integer
-                        found = InStrRev(Trim(FileName), ".")
-                        Dim fl As String
-                        fl = Right(Trim(FileName), Len(Trim(FileName)) - found)
-
                         Response.Clear()
                         Response.Buffer = True
                         Response.ContentType = "application/octet-stream"
@@ -576,14 +532,10 @@ Partial Public Class _Default
             e.Row.Cells(4).BackColor = Drawing.Color.LightGray
         End If
 
-        ' This test is the same as comparing RowType with DataControlRowType.DataRow.
-        If e.Row.RowType.ToString = "DataRow" Then
+        If e.Row.RowType = DataControlRowType.DataRow Then
 
 
             Dim itemX As String = e.Row.Cells(0).Text
-            Dim ne As String
-
-            ne = Str(Day(Now))
 
             ' Hover sets the row's bgColor, but the LightGray on the selected row's cells paints
             ' over it, so that row stays gray.
@@ -606,13 +558,10 @@ Partial Public Class _Default
     ''' </summary>
     Protected Sub GridView_RowDataBoundF(ByVal sender As Object, ByVal e As GridViewRowEventArgs)
 
-        If e.Row.RowType.ToString = "DataRow" Then
+        If e.Row.RowType = DataControlRowType.DataRow Then
 
-            Dim ne As String
             Dim itemX As String = e.Row.Cells(0).Text
 
-
-            ne = Str(Day(Now))
 
             e.Row.Attributes("onMouseOver") = "this.bgColor='wheat';"
             e.Row.Attributes("onMouseLeave") = "this.bgColor='#efeeef';"
@@ -628,13 +577,10 @@ Partial Public Class _Default
     Protected Sub GridView_RowDataBoundP(ByVal sender As Object, ByVal e As GridViewRowEventArgs)
 
         ' Click behavior matches GridView_RowDataBoundF, with the key sent as "ip".
-        If e.Row.RowType.ToString = "DataRow" Then
+        If e.Row.RowType = DataControlRowType.DataRow Then
 
-            Dim ne As String
             Dim itemX As String = e.Row.Cells(0).Text
 
-
-            ne = Str(Day(Now))
 
             e.Row.Attributes("onMouseOver") = "this.bgColor='wheat';"
             e.Row.Attributes("onMouseLeave") = "this.bgColor='#efeeef';"
@@ -651,13 +597,10 @@ Partial Public Class _Default
     ''' </summary>
     Protected Sub GridView_RowDataBoundG(ByVal sender As Object, ByVal e As GridViewRowEventArgs)
 
-        If e.Row.RowType.ToString = "DataRow" Then
+        If e.Row.RowType = DataControlRowType.DataRow Then
 
-            Dim ne As String
             Dim itemX As String = e.Row.Cells(0).Text
 
-
-            ne = Str(Day(Now))
 
             e.Row.Attributes("onMouseOver") = "this.bgColor='wheat';"
             e.Row.Attributes("onMouseLeave") = "this.bgColor='#efeeef';"

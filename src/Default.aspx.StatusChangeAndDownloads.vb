@@ -277,7 +277,6 @@ Partial Public Class _Default
             If DR.HasRows Then
                 Do While DR.Read
                     Console.WriteLine(DR.GetBoolean(0))
-                    Dim stt As Boolean = DR.GetBoolean(0)
                 Loop
             Else
                 Console.WriteLine("No rows found.")
@@ -302,16 +301,6 @@ Partial Public Class _Default
                     If DR.IsDBNull(0) Then
                         Console.WriteLine("{0} is unavailable.", s)
                     Else
-                        Dim file_ext As String
-
-                        ' For "scan.pdf" InStrRev gives 5, so Right takes 8 - 5 = 3 characters,
-                        ' "pdf". A name with no dot gives 0, and Right returns the whole name.
-                        Dim dovar As Integer = InStrRev(Trim(s), ".")
-
-
-                        file_ext = Right(Trim(s), Len(Trim(s)) - dovar)
-
-
                         ' Clear drops any page output already buffered, so the body holds only the
                         ' file bytes.
                         httpResponse.Clear()
@@ -354,7 +343,6 @@ Partial Public Class _Default
             If DR.HasRows Then
                 Do While DR.Read
                     Console.WriteLine(DR.GetBoolean(0))
-                    Dim stt As Boolean = DR.GetBoolean(0)
                 Loop
             Else
                 Console.WriteLine("No rows found.")
@@ -376,14 +364,6 @@ Partial Public Class _Default
                     If DR.IsDBNull(0) Then
                         Console.WriteLine("{0} is unavailable.", s)
                     Else
-                        Dim file_ext As String
-
-                        Dim dovar As Integer = InStrRev(Trim(s), ".")
-
-
-                        file_ext = Right(Trim(s), Len(Trim(s)) - dovar)
-
-
                         httpResponse.Clear()
                         httpResponse.Buffer = True
                         httpResponse.ContentType = "application/octet-stream"
@@ -422,8 +402,6 @@ Partial Public Class _Default
                 Do While DR.Read
                     Console.WriteLine(DR.GetBoolean(0))
 
-                    Dim stt As Boolean = DR.GetBoolean(0)
-
                 Loop
             Else
                 Console.WriteLine("No rows found.")
@@ -444,14 +422,6 @@ Partial Public Class _Default
                     If DR.IsDBNull(0) Then
                         Console.WriteLine("{0} is unavailable.", s)
                     Else
-                        Dim file_ext As String
-
-                        Dim dovar As Integer = InStrRev(Trim(s), ".")
-
-
-                        file_ext = Right(Trim(s), Len(Trim(s)) - dovar)
-
-
                         httpResponse.Clear()
                         httpResponse.Buffer = True
                         httpResponse.ContentType = "application/octet-stream"
@@ -487,7 +457,6 @@ Partial Public Class _Default
             If DR.HasRows Then
                 Do While DR.Read
                     Console.WriteLine(DR.GetBoolean(0))
-                    Dim stt As Boolean = DR.GetBoolean(0)
                 Loop
             Else
                 Console.WriteLine("No rows found.")
@@ -510,14 +479,6 @@ Partial Public Class _Default
                     If DR.IsDBNull(0) Then
                         Console.WriteLine("{0} is unavailable.", s)
                     Else
-                        Dim file_ext As String
-
-                        Dim dovar As Integer = InStrRev(Trim(s), ".")
-
-
-                        file_ext = Right(Trim(s), Len(Trim(s)) - dovar)
-
-
                         httpResponse.Clear()
                         httpResponse.Buffer = True
                         httpResponse.ContentType = "application/octet-stream"
