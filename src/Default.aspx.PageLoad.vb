@@ -243,11 +243,11 @@ Partial Public Class _Default
             End Using
             Dim CurrentWebAddress As String = Request.Url.AbsoluteUri.ToString()
             ' The link value is whatever follows the last "=" in the full URL. For
-            ' ".../Default.aspx?id=42", AA is the position of that "=", BB is 2 and parvv becomes
-            ' "42". With no "=" in the URL, AA is 0 and parvv is the whole URL.
-            Dim AA As Integer = InStrRev(CurrentWebAddress, "=")
-            Dim BB As Integer = Len(CurrentWebAddress) - AA
-            parvv = Right(CurrentWebAddress, BB)
+            ' ".../Default.aspx?id=42", equalsAt is the position of that "=", valueLength is 2 and
+            ' parvv becomes "42". With no "=" in the URL, equalsAt is 0 and parvv is the whole URL.
+            Dim equalsAt As Integer = InStrRev(CurrentWebAddress, "=")
+            Dim valueLength As Integer = Len(CurrentWebAddress) - equalsAt
+            parvv = Right(CurrentWebAddress, valueLength)
             ' parvv is later passed to CInt or CDec, so after these removals it must still read as
             ' a number, or the conversion throws.
             parvv = Replace(parvv, "'", "")
@@ -275,10 +275,10 @@ Partial Public Class _Default
             parvv = Replace(parvv, "DROP", "")
             parvv = Replace(parvv, "table", "")
             parvv = Replace(parvv, "TABLE", "")
-            ' DAC is the three characters that end at that last "=". So "?id=42" gives "id=" and
+            ' linkKey is the three characters that end at that last "=". So "?id=42" gives "id=" and
             ' "?if=7" gives "if=". Only "id=", "if=", "ip=" and "ig=" are acted on below. With no
-            ' "=" in the URL, DAC is empty and matches none of them.
-            Dim DAC As String = Right(Left(CurrentWebAddress, AA), 3)
+            ' "=" in the URL, linkKey is empty and matches none of them.
+            Dim linkKey As String = Right(Left(CurrentWebAddress, equalsAt), 3)
             Dim savedType As String = Session("jura0")
             ' On first load, the stored type is restored only when it is one of the three known
             ' names.
@@ -288,15 +288,15 @@ Partial Public Class _Default
                 End If
             Else
                 ' On postback with a type other than the one in Session("jura0"), the key named by
-                ' DAC is set to 0. Each stored id belongs to one table only. An unchanged type
+                ' linkKey is set to 0. Each stored id belongs to one table only. An unchanged type
                 ' leaves every key as it is.
                 If savedType = DropDownList1.SelectedValue Then
                 Else
                     If savedType = "Входящие" Or savedType = "Исходящие" Or savedType = "Внутренние" Then
-                        If DAC = "id=" Then Session("nini") = 0
-                        If DAC = "if=" Then Session("nfnf") = 0
-                        If DAC = "ip=" Then Session("nfnfp") = 0
-                        If DAC = "ig=" Then Session("nfnfg") = 0
+                        If linkKey = "id=" Then Session("nini") = 0
+                        If linkKey = "if=" Then Session("nfnf") = 0
+                        If linkKey = "ip=" Then Session("nfnfp") = 0
+                        If linkKey = "ig=" Then Session("nfnfg") = 0
                     End If
                 End If
             End If
@@ -425,16 +425,16 @@ Partial Public Class _Default
                     End If
                 Else
                     ' A new link replaces any earlier file choice. All three file keys are cleared
-                    ' first, so only the key named by DAC can be non-zero after this request.
+                    ' first, so only the key named by linkKey can be non-zero after this request.
                     Session("nfnf") = 0 : Session("nfnfp") = 0 : Session("nfnfg") = 0
                     ' When restricted is False, the number from the link is stored with no ownership
                     ' check. This matches the lists below, which are not filtered by pop1 to pop5
                     ' in that case.
                     If restricted = False Then
-                        If DAC = "id=" Then Session("nini") = CInt(parvv)
-                        If DAC = "if=" Then Session("nfnf") = CInt(parvv)
-                        If DAC = "ip=" Then Session("nfnfp") = CInt(parvv)
-                        If DAC = "ig=" Then Session("nfnfg") = CInt(parvv)
+                        If linkKey = "id=" Then Session("nini") = CInt(parvv)
+                        If linkKey = "if=" Then Session("nfnf") = CInt(parvv)
+                        If linkKey = "ip=" Then Session("nfnfp") = CInt(parvv)
+                        If linkKey = "ig=" Then Session("nfnfg") = CInt(parvv)
 
                         ' The redirect drops the query string, so the next request takes the
                         ' "aspx" branch and shows the stored record or file. Response.Redirect
@@ -445,7 +445,7 @@ Partial Public Class _Default
                         ' trimmed, equals the user name in Session("usverr") or the group name in
                         ' Session("aad"). The list queries further down apply the same rule in
                         ' SQL, so both must change together.
-                        If DAC = "id=" Then
+                        If linkKey = "id=" Then
                             Using connresp As New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
                                 Dim cmd As New NpgsqlCommand("SELECT pop1, pop2, pop3, pop4, pop5 FROM vx where nom = @par;", connresp)
                                 cmd.Parameters.AddWithValue("@par", CDec(parvv))
@@ -469,7 +469,7 @@ Partial Public Class _Default
                         ' A file link names a fotvx row, not a register record. So the owning
                         ' record number nnreg is read first, and the ownership check runs on that
                         ' vx record.
-                        If DAC = "if=" Then
+                        If linkKey = "if=" Then
                             Using connresp As New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
                                 Dim nom2 As Decimal
                                 Dim cmd As New NpgsqlCommand("SELECT nnreg FROM fotvx where dopn = @par;", connresp)
@@ -507,7 +507,7 @@ Partial Public Class _Default
 
                         ' An "ip=" link names a vxpril row by nono. Its owning record is held in
                         ' nomm rather than nnreg.
-                        If DAC = "ip=" Then
+                        If linkKey = "ip=" Then
                             Using connresp As New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
                                 Dim nom2 As Decimal
                                 Dim cmd As New NpgsqlCommand("SELECT nomm FROM vxpril where nono = @par;", connresp)
@@ -540,7 +540,7 @@ Partial Public Class _Default
 
                         ' An "ig=" link names an avxof row by dopn. Its owning record is nnreg,
                         ' checked the same way as above.
-                        If DAC = "ig=" Then
+                        If linkKey = "ig=" Then
                             Using connresp As New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
                                 Dim nom2 As Decimal
                                 Dim cmd As New NpgsqlCommand("SELECT nnreg FROM avxof where dopn = @par;", connresp)
@@ -691,14 +691,14 @@ Partial Public Class _Default
                     Session("nfnf") = 0 : Session("nfnfg") = 0
 
                     If restricted = False Then
-                        If DAC = "id=" Then Session("nini") = CInt(parvv)
-                        If DAC = "if=" Then Session("nfnf") = CInt(parvv)
-                        If DAC = "ig=" Then Session("nfnfg") = CInt(parvv)
+                        If linkKey = "id=" Then Session("nini") = CInt(parvv)
+                        If linkKey = "if=" Then Session("nfnf") = CInt(parvv)
+                        If linkKey = "ig=" Then Session("nfnfg") = CInt(parvv)
 
                         Response.Redirect("Default.aspx")
                     Else
                         ' Same ownership rule on ish, keyed by nomis.
-                        If DAC = "id=" Then
+                        If linkKey = "id=" Then
                             Using connresp As New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
                                 Dim cmd As New NpgsqlCommand("SELECT pop1, pop2, pop3, pop4, pop5 FROM ish where nomis = @par;", connresp)
                                 cmd.Parameters.AddWithValue("@par", CDec(parvv))
@@ -718,7 +718,7 @@ Partial Public Class _Default
 
                         ' The fotis row gives the owning outgoing record in nnreg, which is then
                         ' checked in ish.
-                        If DAC = "if=" Then
+                        If linkKey = "if=" Then
                             Using connresp As New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
                                 Dim nom2 As Decimal
                                 Dim cmd As New NpgsqlCommand("SELECT nnreg FROM fotis where dopn = @par;", connresp)
@@ -751,7 +751,7 @@ Partial Public Class _Default
 
                         ' The aisof row gives the owning outgoing record in nnreg, which is then
                         ' checked in ish.
-                        If DAC = "ig=" Then
+                        If linkKey = "ig=" Then
                             Using connresp As New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
                                 Dim nom2 As Decimal
                                 Dim cmd As New NpgsqlCommand("SELECT nnreg FROM aisof where dopn = @par;", connresp)
@@ -910,18 +910,18 @@ Partial Public Class _Default
                     End If
                 Else
                     ' As for incoming records, all three file keys are cleared before the one
-                    ' named by DAC is set.
+                    ' named by linkKey is set.
                     Session("nfnf") = 0 : Session("nfnfp") = 0 : Session("nfnfg") = 0
                     If restricted = False Then
-                        If DAC = "id=" Then Session("nini") = CInt(parvv)
-                        If DAC = "if=" Then Session("nfnf") = CInt(parvv)
-                        If DAC = "ip=" Then Session("nfnfp") = CInt(parvv)
-                        If DAC = "ig=" Then Session("nfnfg") = CInt(parvv)
+                        If linkKey = "id=" Then Session("nini") = CInt(parvv)
+                        If linkKey = "if=" Then Session("nfnf") = CInt(parvv)
+                        If linkKey = "ip=" Then Session("nfnfp") = CInt(parvv)
+                        If linkKey = "ig=" Then Session("nfnfg") = CInt(parvv)
 
                         Response.Redirect("Default.aspx")
                     Else
                         ' Same ownership rule on vnu, keyed by nomis.
-                        If DAC = "id=" Then
+                        If linkKey = "id=" Then
                             Using connresp As New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
                                 Dim cmd As New NpgsqlCommand("SELECT pop1, pop2, pop3, pop4, pop5 FROM vnu where nomis = @par;", connresp)
                                 cmd.Parameters.AddWithValue("@par", CDec(parvv))
@@ -940,7 +940,7 @@ Partial Public Class _Default
                         End If
 
                         ' The fotvnu row gives the owning internal record in nnreg.
-                        If DAC = "if=" Then
+                        If linkKey = "if=" Then
                             Using connresp As New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
                                 Dim nom2 As Decimal
                                 Dim cmd As New NpgsqlCommand("SELECT nnreg FROM fotvnu where dopn = @par;", connresp)
@@ -972,7 +972,7 @@ Partial Public Class _Default
                         End If
 
                         ' The vnpril row gives the owning internal record in nomm.
-                        If DAC = "ip=" Then
+                        If linkKey = "ip=" Then
                             Using connresp As New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
                                 Dim nom2 As Decimal
                                 Dim cmd As New NpgsqlCommand("SELECT nomm FROM vnpril where nono = @par;", connresp)
@@ -1004,7 +1004,7 @@ Partial Public Class _Default
                         End If
 
                         ' The avnof row gives the owning internal record in nnreg.
-                        If DAC = "ig=" Then
+                        If linkKey = "ig=" Then
                             Using connresp As New NpgsqlConnection(GetConnectionStringByName("DefaultConnection"))
                                 Dim nom2 As Decimal
                                 Dim cmd As New NpgsqlCommand("SELECT nnreg FROM avnof where dopn = @par;", connresp)
