@@ -5,7 +5,6 @@ Imports System.Web
 Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.IO
-Imports System.Net.NetworkInformation
 Partial Public Class _Default
     Inherits Page
     ''' <summary>

@@ -5,11 +5,9 @@ Imports System
 Imports System.Linq
 Imports System.IO
 Imports System.Text
-Imports System.Web.UI.HtmlTextWriter
 Imports Microsoft.VisualBasic
 Imports Npgsql
 Imports System.Data
-Imports System.Data.OleDb
 Imports System.Configuration
 
 Partial Public Class _Default
@@ -59,7 +57,7 @@ Partial Public Class _Default
             ' Looks up the row keyed by the user's parent value, only among rows whose own parent
             ' is '0_'. Its text goes to Session("aad"). With no match, Session("aad") keeps
             ' whatever an earlier request stored.
-            command = New npgsqlCommand("SELECT text, parent FROM login9 where key = @key and parent = '0_' ;", conn)
+            command = New NpgsqlCommand("SELECT text, parent FROM login9 where key = @key and parent = '0_' ;", conn)
             command.Parameters.AddWithValue("key", groupKey)
             DR = command.ExecuteReader
             If DR.HasRows Then
@@ -73,7 +71,7 @@ Partial Public Class _Default
             DR.Close()
             ' Takes nn of the rekv row named by DropDownList2. The last matching row wins. With
             ' none, Session("baas") stays 1.
-            command = New npgsqlCommand("SELECT nn FROM rekv where naim=@naim;", conn)
+            command = New NpgsqlCommand("SELECT nn FROM rekv where naim=@naim;", conn)
             command.Parameters.AddWithValue("naim", DropDownList2.SelectedValue)
             DR = command.ExecuteReader
             If DR.HasRows Then
