@@ -12,7 +12,7 @@ Partial Public Class _Default
         Session("pepe") = 0
         Session("serr") = ""
         Session("sese") = ""
-        Session("dese") = 1
+        Session("dese") = SortDirection.Descending
 
         Dim orgNumber As Decimal
 

@@ -241,7 +241,7 @@ Partial Public Class _Default
                 dataReader.Close()
                 connect.Close()
             End Using
-            Dim CurrentWebAddress As String = Request.Url.AbsoluteUri.ToString()
+            Dim CurrentWebAddress As String = Request.Url.AbsoluteUri
             ' The link value is whatever follows the last "=" in the full URL. For
             ' ".../Default.aspx?id=42", equalsAt is the position of that "=", valueLength is 2 and
             ' parvv becomes "42". With no "=" in the URL, equalsAt is 0 and parvv is the whole URL.
@@ -376,7 +376,7 @@ Partial Public Class _Default
                 ' The URL ends in "aspx" only when it has no query string. In that case this
                 ' branch shows what the session already holds. The Else branch takes a new id from
                 ' the link, stores it in the session and redirects back here.
-                If Right(Request.Url.AbsoluteUri.ToString(), 4) = "aspx" Then
+                If Right(Request.Url.AbsoluteUri, 4) = "aspx" Then
                     If Session("nini") > 0 Then
                         Panel3.Visible = False
                         Panel4.Visible = True
@@ -623,7 +623,7 @@ Partial Public Class _Default
                 End If
                 ' As above, a URL ending in "aspx" shows the session's choice, and any other URL
                 ' takes a new id from the link.
-                If Right(Request.Url.AbsoluteUri.ToString(), 4) = "aspx" Then
+                If Right(Request.Url.AbsoluteUri, 4) = "aspx" Then
                     If Session("nini") > 0 Then
                         Panel3.Visible = False
                         Panel4.Visible = False
@@ -856,7 +856,7 @@ Partial Public Class _Default
 
                 ' As above, a URL ending in "aspx" shows the session's choice, and any other URL
                 ' takes a new id from the link.
-                If Right(Request.Url.AbsoluteUri.ToString(), 4) = "aspx" Then
+                If Right(Request.Url.AbsoluteUri, 4) = "aspx" Then
                     If Session("nini") > 0 Then
                         Panel3.Visible = False
                         Panel4.Visible = False

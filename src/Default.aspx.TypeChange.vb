@@ -45,7 +45,7 @@ Partial Class _Default
             GridView3.Visible = True
         End If
         Session("sese") = ""
-        Session("dese") = 1
+        Session("dese") = SortDirection.Descending
         Session("serr") = ""
         ' Panel3 is always the one left visible after a type change, whatever panel was showing
         ' before.
